@@ -1,0 +1,18 @@
+Partial Public Class ImagingVariables
+
+    ''' <summary>
+    ''' Converts Image from Byte Array
+    ''' </summary>
+    ''' <param name="ImgByte">Image in Byte Array</param>
+    ''' <returns>Image</returns>
+    Public Function StringImage(ByVal ImgByte As Byte()) As Image
+        Try
+            Dim ms As New IO.MemoryStream(ImgByte)
+            Return Image.FromStream(ms)
+        Catch ex As Exception
+            Dim imgBlank As Image = Nothing
+            Return imgBlank
+        End Try
+    End Function
+
+End Class

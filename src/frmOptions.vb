@@ -1,0 +1,100 @@
+Public Class frmOptions
+    Inherits System.Windows.Forms.Form
+    ''' <summary>
+    ''' frm is a new frmMain, so the grid font and StringToColor come from that instance. Field
+    ''' initializers run in declaration order, so it must stay declared above DataGridFont.
+    ''' </summary>
+    Private frm As New frmMain
+    Public DataGridFont As System.Drawing.Font = frm.DataGrid1.Font
+
+    Public Sub New()
+        MyBase.New()
+
+        'This call is required by the Windows Form Designer.
+        InitializeComponent()
+
+        'Add any initialization after the InitializeComponent() call
+        AddHandler Me.Load, AddressOf frmOptions_Load
+        ' These are wired here, not with Handles, so adding Handles as well would run them twice.
+        AddHandler btnOk.Click, AddressOf btnOk_Click
+    End Sub
+
+    Private Sub btnCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCancel.Click
+        Me.Close()
+    End Sub
+    Private Sub btnHelp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnHelp.Click
+        Dim hp As New Dranelix.HelpSystem
+        hp.Activate(8)
+    End Sub
+    Private Sub chbConnNever_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chbConnNever.CheckedChanged
+        If chbConnNever.Checked = True Then
+            ' Never saving connections forces the stored list off and locks that choice.
+            chbConnList.Checked = True
+            chbConnList.Enabled = False
+        Else
+            chbConnList.Enabled = True
+        End If
+    End Sub
+    Private Sub chbEdit_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chbEdit.CheckedChanged
+        ' Without editing, the validation and memo options are cleared and locked. Re-checking
+        ' this box does not restore them.
+        If chbEdit.Checked = False Then
+            chbFormat.Checked = False
+            chbFormat.Enabled = False
+            chbErrMsg.Checked = False
+            chbErrMsg.Enabled = False
+            chbMemo.Checked = False
+            chbMemo.Enabled = False
+        Else
+            chbFormat.Enabled = True
+            chbErrMsg.Enabled = True
+            chbMemo.Enabled = True
+        End If
+    End Sub
+    Private Sub chbFormat_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chbFormat.CheckedChanged
+        If chbFormat.Checked = False Then
+            chbErrMsg.Enabled = False
+            chbErrMsg.Checked = False
+        Else
+            chbErrMsg.Enabled = True
+            ' Turning validation back on restores the error-message choice from AReportErrors.
+            chbErrMsg.Checked = AReportErrors
+        End If
+    End Sub
+    Private Sub btnBackColor_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnBackColor.Click, btnForeColor.Click, btnAltBackColor.Click, btnAltForeColor.Click, btnTtlBackColor.Click
+        ' One handler serves all five colour buttons, and each button's BackColor holds its chosen
+        ' colour.
+        ColorDialog1.Color = CType(sender.BackColor, System.Drawing.Color)
+        If ColorDialog1.ShowDialog() = DialogResult.OK Then sender.BackColor = ColorDialog1.Color
+    End Sub
+    Private Sub btnReset_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnReset.Click
+        ' The font is not reset here.
+        btnBackColor.BackColor = frm.StringToColor("-1")
+        btnAltBackColor.BackColor = frm.StringToColor("-2894893")
+        btnAltForeColor.BackColor = frm.StringToColor("-8689426")
+        btnForeColor.BackColor = frm.StringToColor("-12042869")
+        btnTtlBackColor.BackColor = frm.StringToColor("-1644806")
+        chbAlter.Checked = True
+        chbRowID.Checked = True
+    End Sub
+    Private Sub chbAlter_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chbAlter.CheckedChanged
+        btnAltBackColor.Enabled = chbAlter.Checked
+        Label10.Enabled = chbAlter.Checked
+    End Sub
+    Private Sub btnFont_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnFont.Click
+        Try
+            With FontDialog1
+                .Font = frm.DataGrid1.Font
+                ' The dialog result is not checked, so on Cancel .Font still holds the grid font
+                ' set above.
+                .ShowDialog()
+                CurrentDGFontName = .Font.Name
+                CurrentDGFontStyle = .Font.Style.ToString
+                ' CInt rounds to the nearest even integer, so 8.25 gives "8" and 9.5 gives "10".
+                CurrentDGFontSize = CStr(CInt(.Font.Size))
+                DataGridFont = .Font
+            End With
+        Catch
+        End Try
+    End Sub
+End Class
