@@ -21,6 +21,12 @@ Public Class DateTimeBox
     ''  case
     Private toggle As Boolean
 
+    Public Sub New()
+        MyBase.New()
+        InitializeComponent()
+        AddHandler Me.Leave, AddressOf PerformNav
+    End Sub
+
     ''#######################################################################
     '' ### task logic ###
 
