@@ -11,6 +11,16 @@ Public Class frmFront
         AddHandler MyBase.Load, AddressOf frmFront_Load
     End Sub
 
+    Private Sub frmFront_Load(ByVal sender As Object, ByVal e As System.EventArgs)
+        ' The demo picture and the buy link show while the program is restricted.
+        PictureBoxDemo.Visible = GlobModl.restricted
+        Label5.Visible = GlobModl.restricted
+        Label6.Visible = GlobModl.restricted
+        lnkLabel.Visible = GlobModl.restricted
+        PictureBoxReg.Visible = Not GlobModl.restricted
+        Timer1.Enabled = True
+    End Sub
+
     ''' <summary>
     ''' The splash closes three ways: when the timer fires, when Enter is pressed, or when the
     ''' button is clicked.

@@ -1,0 +1,34 @@
+''' <summary>
+''' Program-wide values shared by the forms and controls.
+''' </summary>
+Public Module GlobModl
+    ''' <summary>The program's folder, with a trailing separator.</summary>
+    Public strInstallDir As String = AppDomain.CurrentDomain.BaseDirectory
+    ''' <summary>True until the program is registered.</summary>
+    Public restricted As Boolean = True
+    ''' <summary>The schema (user) of the open database connection.</summary>
+    Public curSchema As String
+
+    ' Guards read in the editing controls' constructors.
+    Public CheckProdFunc As Boolean = True
+    Public CheckBuildFunc As Boolean = True
+    Public isDll As Boolean = False
+    Public isLoadedFromTextEditor As Boolean = False
+
+    ''' <summary>3 while frmOpenDB's database box and query box lock each other (ODBC).</summary>
+    Public giResetCtrl As Integer
+
+    ' Find and Replace dialog values (frmFind).
+    Public funStrFind As String = ""
+    Public funStrReplace As String = ""
+    Public funMatchCase As Boolean
+    Public funSearchUp As Boolean
+    ''' <summary>0 Find, 1 Replace, 2 Replace All.</summary>
+    Public funSearchFor As Integer
+    Public funShowFindDlg As Boolean
+    Public funDraggedTop As Integer
+    Public funDraggedLeft As Integer
+    Public funStrFindLength As Boolean
+    Public funStr_Find As String = ""
+    Public funStr_Replace As String = ""
+End Module

@@ -1,0 +1,4 @@
+Public Enum UiLanguage
+    English
+    TraditionalChinese
+End Enum

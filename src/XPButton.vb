@@ -1,0 +1,36 @@
+''' <summary>
+''' A Button with a tooltip text and its own image alignment type.
+''' </summary>
+Public Class XPButton
+    Inherits System.Windows.Forms.Button
+
+    Public Enum ImageAligns
+        Left
+        Center
+        Right
+    End Enum
+
+    Private _ButtonTipText As String = ""
+    Private _ImageAlign As ImageAligns = ImageAligns.Left
+    Private tip As New ToolTip
+
+    Public Property ButtonTipText() As String
+        Get
+            Return _ButtonTipText
+        End Get
+        Set(ByVal Value As String)
+            _ButtonTipText = Value
+            tip.SetToolTip(Me, Value)
+        End Set
+    End Property
+
+    Public Shadows Property ImageAlign() As ImageAligns
+        Get
+            Return _ImageAlign
+        End Get
+        Set(ByVal Value As ImageAligns)
+            _ImageAlign = Value
+            MyBase.ImageAlign = CType(Choose(Value + 1, ContentAlignment.MiddleLeft, ContentAlignment.MiddleCenter, ContentAlignment.MiddleRight), ContentAlignment)
+        End Set
+    End Property
+End Class
