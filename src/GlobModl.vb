@@ -6,6 +6,9 @@ Public Module GlobModl
     Public strInstallDir As String = AppDomain.CurrentDomain.BaseDirectory
     ''' <summary>True until the program is registered.</summary>
     Public restricted As Boolean = True
+    ''' <summary>The open database connection string, and its kind: "Oracle", "SQLServer" or "ODBC".</summary>
+    Public strConnect As String
+    Public strConnKind As String
     ''' <summary>The schema (user) of the open database connection.</summary>
     Public curSchema As String
 

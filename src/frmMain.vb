@@ -1,4 +1,6 @@
 Public Class frmMain
+    ''' <summary>The database table that the grid shows (empty for a query or an XML document).</summary>
+    Public CurTableName As String = ""
 
     Public Sub New()
         MyBase.New()
