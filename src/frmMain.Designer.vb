@@ -40,6 +40,7 @@ Partial Class frmMain
     Friend WithEvents pnlLeft As System.Windows.Forms.Panel
     Friend WithEvents Splitter1 As System.Windows.Forms.Splitter
     Friend WithEvents DataGrid1 As System.Windows.Forms.DataGrid
+    Friend WithEvents lstTables As System.Windows.Forms.ListBox
 
     <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
         Me.components = New System.ComponentModel.Container()
@@ -69,6 +70,7 @@ Partial Class frmMain
         Me.pnlLeft = New System.Windows.Forms.Panel()
         Me.Splitter1 = New System.Windows.Forms.Splitter()
         Me.DataGrid1 = New System.Windows.Forms.DataGrid()
+        Me.lstTables = New System.Windows.Forms.ListBox()
         CType(Me.DataGrid1, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.SuspendLayout()
         '
@@ -146,6 +148,13 @@ Partial Class frmMain
         Me.pnlLeft.Name = "pnlLeft"
         Me.pnlLeft.Size = New System.Drawing.Size(220, 473)
         Me.pnlLeft.TabIndex = 0
+        Me.pnlLeft.Controls.Add(Me.lstTables)
+        '
+        'lstTables
+        '
+        Me.lstTables.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.lstTables.Name = "lstTables"
+        Me.lstTables.TabIndex = 0
         '
         'Splitter1
         '

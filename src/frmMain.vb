@@ -91,6 +91,72 @@ Public Class frmMain
 #End Region
 
 #Region " Database connection "
+
+    Private Sub MenuFileConnect_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuFileConnect.Click
+        Dim frm As New frmOpenDB
+        frm.ShowDialog()
+        If frm.ReturnCode Then
+            DataGrid1.DataSource = Nothing
+            CurTableName = ""
+            lstTables.Items.Clear()
+            If strConnKind = "ODBC" Then
+                If frm.RichTextBox1.Text.Trim <> "" Then
+                    LoadTable("", frm.RichTextBox1.Text.Trim)
+                ElseIf frm.txbxConnStr.Text.Trim <> "" Then
+                    LoadTable(frm.txbxConnStr.Text.Trim)
+                End If
+            Else
+                ' The user's tables, listed beside the grid.
+                Dim sql As String = "SELECT table_name FROM user_tables ORDER BY table_name"
+                If strConnKind = "SQLServer" Then sql = "SELECT table_name FROM information_schema.tables WHERE table_type = 'BASE TABLE' ORDER BY table_name"
+                Dim dt As DataTable = GetData(sql)
+                If Not dt Is Nothing Then
+                    For Each dr As DataRow In dt.Rows
+                        lstTables.Items.Add(dr(0))
+                    Next
+                End If
+                lstTables.BringToFront()
+            End If
+        End If
+        frm.Dispose()
+    End Sub
+
+    Private Sub lstTables_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles lstTables.SelectedIndexChanged
+        If lstTables.SelectedIndex >= 0 Then LoadTable(lstTables.SelectedItem)
+    End Sub
+
+    ''' <summary>
+    ''' Shows the rows of a table of the open connection in the grid, or those of query when it is
+    ''' given (name is then empty); CurTableName becomes name.
+    ''' </summary>
+    Public Sub LoadTable(ByVal name As String, Optional ByVal query As String = "")
+        Dim dt As DataTable = GetData(IIf(query = "", "SELECT * FROM " & name, query))
+        If dt Is Nothing Then Exit Sub
+        dt.TableName = IIf(name = "", "Query", name)
+        CurTableName = name
+        DataGrid1.DataSource = dt
+    End Sub
+
+    ''' <summary>
+    ''' The rows that sql gives through the open connection, or Nothing after telling why not.
+    ''' </summary>
+    Private Function GetData(ByVal sql As String) As DataTable
+        Dim dt As New DataTable
+        Dim da As System.Data.Common.DbDataAdapter
+        Try
+            If strConnKind = "ODBC" Then
+                da = New System.Data.Odbc.OdbcDataAdapter(sql, strConnect)
+            Else
+                da = New System.Data.OleDb.OleDbDataAdapter(sql, strConnect)
+            End If
+            da.Fill(dt)
+            Return dt
+        Catch ex As Exception
+            MessageBox.Show(ex.Message, "Dranelix", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Return Nothing
+        End Try
+    End Function
+
 #End Region
 
 #Region " Grid columns "

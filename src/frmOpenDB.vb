@@ -168,7 +168,127 @@ Public Class frmOpenDB
     ' These fields always take frmConnections' values, whatever the dialog result.
     txbxUserName.Text = frmConnections.UserName
     txbxPassword.Text = frmConnections.Password
-    txbxConnStr.Text = frmConnections.ConnStr
+    ' An ODBC connection is stored under its DSN, which is picked in the DSN list.
+    If rbODBC.Checked Then
+      ListBox1.SelectedIndex = ListBox1.Items.IndexOf(frmConnections.ConnStr)
+    Else
+      txbxConnStr.Text = frmConnections.ConnStr
+    End If
+  End Sub
+
+  Private Sub rbODBC_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles rbODBC.CheckedChanged
+    If Not rbODBC.Checked Then Exit Sub
+    ' The table box and the query box lock each other.
+    giResetCtrl = 3
+    RichTextBox1.Enabled = (txbxConnStr.Text = "")
+    txbxConnStr.Enabled = (RichTextBox1.Text = "")
+
+    Label5.Enabled = True
+    Label5.Text = "or"
+    txbxInitCtlg.Visible = False
+    Button1.Enabled = True
+
+    Label6.Visible = True
+    Label7.Visible = True
+    RichTextBox1.Visible = True
+    ListBox1.Visible = True
+    Label4.Text = "Table"
+
+    'The DSN list stands above the LogOn Info Panel, which ends below RichTextBox1
+    Panel2.Top = ListBox1.Top + ListBox1.Height + 5
+    Panel2.Height = RichTextBox1.Top + RichTextBox1.Height + 5
+
+    Me.Height = Panel2.Top + Panel2.Height + Panel1.Height + SystemInformation.BorderSize.Height + SystemInformation.FrameBorderSize.Height + SystemInformation.Border3DSize.Height + SystemInformation.CaptionHeight
+  End Sub
+
+  Private Sub Button1_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button1.Click
+    Try
+      Process.Start("odbcad32.exe")
+    Catch ex As Exception
+      MessageBox.Show("Cannot start the ODBC Administrator:" & ControlChars.Lf & ex.Message, "Dranelix", MessageBoxButtons.OK, MessageBoxIcon.Error)
+    End Try
+  End Sub
+
+  <DllImport("odbc32.dll")> Private Shared Function SQLAllocHandle(ByVal HandleType As Short, ByVal InputHandle As IntPtr, ByRef OutputHandle As IntPtr) As Short
+  End Function
+  <DllImport("odbc32.dll")> Private Shared Function SQLSetEnvAttr(ByVal EnvironmentHandle As IntPtr, ByVal Attribute As Integer, ByVal Value As IntPtr, ByVal StringLength As Integer) As Short
+  End Function
+  <DllImport("odbc32.dll")> Private Shared Function SQLDataSources(ByVal EnvironmentHandle As IntPtr, ByVal Direction As Short, ByVal ServerName As System.Text.StringBuilder, ByVal BufferLength1 As Short, ByRef NameLength1 As Short, ByVal Description As System.Text.StringBuilder, ByVal BufferLength2 As Short, ByRef NameLength2 As Short) As Short
+  End Function
+  <DllImport("odbc32.dll")> Private Shared Function SQLFreeHandle(ByVal HandleType As Short, ByVal Handle As IntPtr) As Short
+  End Function
+
+  ' The drivers of the data sources in ListBox1, item by item.
+  Private DsnDrivers As New ArrayList
+
+  Private Sub frmOpenDB_Load(ByVal sender As Object, ByVal e As System.EventArgs)
+    ' The data sources that the ODBC driver manager knows (environment handle 1, ODBC 3, fetch first 2 / next 1).
+    Dim hEnv As IntPtr, n1, n2 As Short, rc As Short
+    Dim sName As New System.Text.StringBuilder(256), sDesc As New System.Text.StringBuilder(256)
+    If SQLAllocHandle(1, IntPtr.Zero, hEnv) = 0 Then
+      SQLSetEnvAttr(hEnv, 200, New IntPtr(3), 0)
+      rc = SQLDataSources(hEnv, 2, sName, 256, n1, sDesc, 256, n2)
+      While rc = 0 Or rc = 1
+        ListBox1.Items.Add(sName.ToString)
+        DsnDrivers.Add(sDesc.ToString)
+        rc = SQLDataSources(hEnv, 1, sName, 256, n1, sDesc, 256, n2)
+      End While
+      SQLFreeHandle(1, hEnv)
+    End If
+    rbOracle.Checked = True
+  End Sub
+
+  Private Sub ListBox1_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    If ListBox1.SelectedIndex >= 0 Then Label1.Text = ListBox1.SelectedItem & " (" & DsnDrivers(ListBox1.SelectedIndex) & ")"
+  End Sub
+
+  Private Sub btnOk_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Dim sUser As String = txbxUserName.Text.Trim, sPwd As String = txbxPassword.Text
+    Dim sDB As String = txbxConnStr.Text.Trim, sConn As String, sKind As String
+    Dim cn As IDbConnection = Nothing
+    If rbODBC.Checked Then
+      If ListBox1.SelectedIndex < 0 Then
+        MessageBox.Show("Please select a data source.", "Dranelix", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+        Exit Sub
+      End If
+      sDB = ListBox1.SelectedItem
+      sKind = "ODBC"
+      sConn = "DSN=" & sDB & ";UID=" & sUser & ";PWD=" & sPwd
+    ElseIf rbSQLServer.Checked Then
+      sKind = "SQLServer"
+      sConn = "Provider=SQLOLEDB;Data Source=" & sDB & ";Initial Catalog=" & txbxInitCtlg.Text.Trim & ";User ID=" & sUser & ";Password=" & sPwd
+    Else
+      sKind = "Oracle"
+      sConn = "Provider=MSDAORA;Data Source=" & sDB & ";User ID=" & sUser & ";Password=" & sPwd
+    End If
+
+    Try
+      If sKind = "ODBC" Then
+        cn = New System.Data.Odbc.OdbcConnection(sConn)
+      Else
+        cn = New System.Data.OleDb.OleDbConnection(sConn)
+      End If
+      cn.Open()
+      ' The query, or else the table, that the main window will show must run.
+      If sKind = "ODBC" Then
+        Dim cmd As IDbCommand = cn.CreateCommand()
+        cmd.CommandText = RichTextBox1.Text.Trim
+        If cmd.CommandText = "" And txbxConnStr.Text.Trim <> "" Then cmd.CommandText = "SELECT * FROM " & txbxConnStr.Text.Trim
+        If cmd.CommandText <> "" Then cmd.ExecuteReader().Close()
+      End If
+    Catch ex As Exception
+      MessageBox.Show("Cannot connect to the database:" & ControlChars.Lf & ex.Message, "Dranelix", MessageBoxButtons.OK, MessageBoxIcon.Error)
+      Exit Sub
+    Finally
+      If Not cn Is Nothing Then cn.Close()
+    End Try
+
+    If chbSaveInfo.Checked Then SaveSetting("Dranelix", "Connections", sDB & " : " & sUser, sPwd)
+    strConnect = sConn
+    strConnKind = sKind
+    curSchema = IIf(sKind = "Oracle", UCase(sUser), sUser)
+    ReturnCode = True
+    Me.Close()
   End Sub
 
 End Class
