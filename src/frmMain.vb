@@ -134,6 +134,7 @@ Public Class frmMain
         If dt Is Nothing Then Exit Sub
         dt.TableName = IIf(name = "", "Query", name)
         CurTableName = name
+        DataGrid1.CaptionText = dt.TableName
         DataGrid1.DataSource = dt
     End Sub
 

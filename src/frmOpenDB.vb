@@ -277,7 +277,7 @@ Public Class frmOpenDB
         If cmd.CommandText <> "" Then cmd.ExecuteReader().Close()
       End If
     Catch ex As Exception
-      MessageBox.Show("Cannot connect to the database:" & ControlChars.Lf & ex.Message, "Dranelix", MessageBoxButtons.OK, MessageBoxIcon.Error)
+      MessageBox.Show("Cannot connect to the database or read the data:" & ControlChars.Lf & ex.Message, "Dranelix", MessageBoxButtons.OK, MessageBoxIcon.Error)
       Exit Sub
     Finally
       If Not cn Is Nothing Then cn.Close()
