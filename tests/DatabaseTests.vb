@@ -59,7 +59,7 @@ Public Class DatabaseTests
     <Fact>
     Public Sub OdbcQueryOrTableFillsTheGrid()
         Dim main As New frmMain
-        ConnectFromMenu(main, "", "SELECT name FROM emp WHERE id > 1")
+        ConnectFromMenu(main, "", "SELECT name FROM emp WHERE id > 1 ORDER BY id")
         Dim dt As DataTable = DirectCast(main.DataGrid1.DataSource, DataTable)
         Assert.Equal(2, dt.Rows.Count)
         Assert.Equal("Bob", dt.Rows(0)("name"))
