@@ -24,7 +24,7 @@ Public Class frmAccessFormats
         Me.Close()
     End Sub
 
-    Private Sub frmAccessFormats_Activated(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub frmAccessFormats_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Activated
 
         Me.r2000.Select()
     End Sub

@@ -36,7 +36,7 @@ Public Class frmConvert
     ''' <summary>
     ''' Used for XlsColDataType when choosing Access column types and insert values.
     ''' </summary>
-    Private objFrm As frmMain
+    Friend objFrm As frmMain
 #End Region
 
 #Region "Private methods"
@@ -127,6 +127,8 @@ Public Class frmConvert
             dlgSave.FileName = Replace(DBDataSet.DataSetName, ".", "_") & "." & Mid(lbl.Tag, 1, 3)
             dlgSave.Filter = Mid(lbl.Tag, 4) & " (*." & Mid(lbl.Tag, 1, 3) & ")|*." & Mid(lbl.Tag, 1, 3)
             dlgSave.ShowDialog()
+            ' Mono ignores FileOk's Me.Close while the save dialog keeps this form disabled.
+            If Not btnOk.Enabled Then Me.Close()
         Catch ex As Exception
         End Try
     End Function

@@ -103,6 +103,22 @@ Public Class frmMain
 #End Region
 
 #Region " Convert "
+
+    Private Sub MenuFileConvert_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuFileConvert.Click
+        Dim tbl As DataTable = TryCast(DataGrid1.DataSource, DataTable)
+        If tbl Is Nothing Then Exit Sub
+        If tbl.DataSet Is Nothing Then
+            Dim ds As New DataSet
+            If tbl.TableName <> "" Then ds.DataSetName = tbl.TableName
+            ds.Tables.Add(tbl)
+        End If
+        Dim frm As New frmConvert
+        frm.DBDataSet = tbl.DataSet
+        frm.DBView = tbl.DefaultView
+        frm.objFrm = Me
+        frm.ShowDialog()
+    End Sub
+
 #End Region
 
 #Region " Table design "
