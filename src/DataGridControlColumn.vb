@@ -24,7 +24,7 @@ Public MustInherit Class DataGridControlColumn
     End Sub
 
     ''' <summary>
-    ''' The cell value as painted.
+    ''' The cell value as text, painted and put into the editor.
     ''' </summary>
     Protected Overridable Function FormatValue(ByVal value As Object) As String
         Return Convert.ToString(value, Globalization.CultureInfo.InvariantCulture)
