@@ -127,6 +127,47 @@ Public Class frmFilter
     End Sub
 
     ''' <summary>
+    ''' Gives tbl and tblXtra one row with the fields of dGrid's table; the grid lists each field's
+    ''' values with a "..." builder button (text, number), or shows a button for the date builder.
+    ''' </summary>
+    Private Sub frmFilter_Load(ByVal sender As Object, ByVal e As EventArgs)
+        Dim src As DataTable = CType(dGrid.DataSource, DataTable)
+        Dim xlstyp As Dranelix.frmMain = New Dranelix.frmMain
+        Dim ts As New DataGridTableStyle
+        Dim col As DataGridColumnStyle
+        tbl.TableName = "Filter"
+        ts.MappingName = tbl.TableName
+        For Each dc As DataColumn In src.Columns
+            tbl.Columns.Add(dc.ColumnName, dc.DataType)
+            tblXtra.Columns.Add(dc.ColumnName, GetType(String))
+            Dim nndx As Integer = xlstyp.XlsColDataType(Mid(dc.DataType.ToString, 8))
+            If nndx = 2 Then
+                Dim btnCol As New DataGridXPButtonColumn
+                AddHandler btnCol.ButtonClick, AddressOf SetupDTXPButtonColumn
+                col = btnCol
+            Else
+                Dim cboCol As New DataGridComboBoxColumn(New DataTableDistinct().SelectDistinct(src, dc.ColumnName), 0, 0, True, False, False, DataGridComboBoxColumn.DisplayModes.ShowValueMember, 0, nndx <> 5)
+                If nndx < 2 Then
+                    AddHandler cboCol.ExtraButtonClick, AddressOf SetupDTTextBoxColumn
+                ElseIf nndx <> 5 Then
+                    AddHandler cboCol.ExtraButtonClick, AddressOf SetupComboBox
+                End If
+                col = cboCol
+            End If
+            col.MappingName = dc.ColumnName
+            col.HeaderText = dc.ColumnName
+            col.NullText = String.Empty
+            ts.GridColumnStyles.Add(col)
+        Next
+        tbl.Rows.Add(tbl.NewRow)
+        tblXtra.Rows.Add(tblXtra.NewRow)
+        tbl.DefaultView.AllowNew = False
+        DataGrid1.TableStyles.Add(ts)
+        DataGrid1.DataSource = tbl
+        Me.Text = Title
+    End Sub
+
+    ''' <summary>
     ''' Keeps the preview in step with each edit in the grid.
     ''' </summary>
     Private Sub dg_Leave(ByVal sender As Object, ByVal e As EventArgs) Handles DataGrid1.Leave, DataGrid1.CurrentCellChanged

@@ -164,6 +164,36 @@ Public Class frmMain
 #End Region
 
 #Region " Filter "
+
+    Private Sub MenuDataFilter_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuDataFilter.Click
+        Dim tbl As DataTable = TryCast(DataGrid1.DataSource, DataTable)
+        If tbl Is Nothing Then Exit Sub
+        Dim frm As New frmFilter
+        frm.Title = "Filter " & tbl.TableName
+        frm.sConn = strConnect
+        frm.tableName = CurTableName
+        frm.dGrid = DataGrid1
+        frm.ShowDialog()
+        Try
+            tbl.DefaultView.RowFilter = If(frm.Filtered, FilterExpression(frm.strCondition), "")
+        Catch ex As Exception
+            MessageBox.Show(ex.Message, "Dranelix", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        End Try
+        frm.Dispose()
+    End Sub
+
+    ''' <summary>
+    ''' A frmFilter condition in DataView filter syntax: the builder words become LIKE and <>, and
+    ''' 'month/day/year' dates become #month/day/year#.
+    ''' </summary>
+    Private Function FilterExpression(ByVal s As String) As String
+        s = System.Text.RegularExpressions.Regex.Replace(s, "\s*begins with\s*'([^']*)'", " LIKE '$1%'")
+        s = System.Text.RegularExpressions.Regex.Replace(s, "\s*ends with\s*'([^']*)'", " LIKE '%$1'")
+        s = System.Text.RegularExpressions.Regex.Replace(s, "\s*contains\s*'([^']*)'", " LIKE '%$1%'")
+        s = System.Text.RegularExpressions.Regex.Replace(s, "'(\d{1,2}/\d{1,2}/\d{4})'", "#$1#")
+        Return s.Replace("!=", "<>")
+    End Function
+
 #End Region
 
 #Region " Options "

@@ -26,7 +26,7 @@ Public Class DatabaseTests
     End Function
 
     ' Once a form that matches is open (a modal dialog the code under test waits in), act on it.
-    Private Shared Sub WhenOpen(ByVal match As Func(Of Form, Boolean), ByVal act As Action(Of Form))
+    Friend Shared Sub WhenOpen(ByVal match As Func(Of Form, Boolean), ByVal act As Action(Of Form))
         Dim tm As New Timer With {.Interval = 100}
         AddHandler tm.Tick, Sub()
                                 Dim found As Form = Nothing
