@@ -162,6 +162,7 @@ Public Class frmFilter
         tbl.Rows.Add(tbl.NewRow)
         tblXtra.Rows.Add(tblXtra.NewRow)
         tbl.DefaultView.AllowNew = False
+        DataGrid1.CaptionVisible = False
         DataGrid1.TableStyles.Add(ts)
         DataGrid1.DataSource = tbl
         Me.Text = Title
