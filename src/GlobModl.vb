@@ -34,4 +34,50 @@ Public Module GlobModl
     Public funStrFindLength As Boolean
     Public funStr_Find As String = ""
     Public funStr_Replace As String = ""
+
+    ' Options (frmOptions), kept in the settings as "Dranelix", "Options".
+    ''' <summary>Validation error messages of the date/time and numeric editors are shown.</summary>
+    Public AReportErrors As Boolean = True
+    ''' <summary>The grid font; an empty name keeps the grid's own font.</summary>
+    Public CurrentDGFontName As String = ""
+    Public CurrentDGFontStyle As String = "Regular"
+    Public CurrentDGFontSize As String = "8"
+    Public AConnNever As Boolean
+    Public AConnNoList As Boolean
+    Public AAllowEdit As Boolean
+    Public AValidate As Boolean = True
+    Public AMemo As Boolean
+    ''' <summary>An item of frmOptions.lstbDateTime, e.g. "MM DD YYYY" (a DateTimeTextBox.Stencils name with spaces).</summary>
+    Public ADTFormat As String = "MM DD YYYY"
+    Public ADTDelimiter As String = "/"
+    ''' <summary>Grid colours as ARGB numbers.</summary>
+    Public ADGBackColor As Integer = -1
+    Public ADGForeColor As Integer = -12042869
+    Public ADGAltBackColor As Integer = -2894893
+    Public ADGTtlForeColor As Integer = -8689426
+    Public ADGTtlBackColor As Integer = -1644806
+    Public AAlternate As Boolean = True
+    Public AShowRowID As Boolean = True
+
+    ''' <summary>Sets the option values from the settings (the defaults above where none is saved).</summary>
+    Public Sub ReadOptions()
+        AConnNever = CBool(GetSetting("Dranelix", "Options", "ConnNever", "False"))
+        AConnNoList = CBool(GetSetting("Dranelix", "Options", "ConnNoList", "False"))
+        AAllowEdit = CBool(GetSetting("Dranelix", "Options", "AllowEdit", "False"))
+        AValidate = CBool(GetSetting("Dranelix", "Options", "Validate", "True"))
+        AReportErrors = CBool(GetSetting("Dranelix", "Options", "ReportErrors", "True"))
+        AMemo = CBool(GetSetting("Dranelix", "Options", "Memo", "False"))
+        ADTFormat = GetSetting("Dranelix", "Options", "DTFormat", "MM DD YYYY")
+        ADTDelimiter = GetSetting("Dranelix", "Options", "DTDelimiter", "/")
+        ADGBackColor = CInt(GetSetting("Dranelix", "Options", "BackColor", "-1"))
+        ADGForeColor = CInt(GetSetting("Dranelix", "Options", "ForeColor", "-12042869"))
+        ADGAltBackColor = CInt(GetSetting("Dranelix", "Options", "AltBackColor", "-2894893"))
+        ADGTtlForeColor = CInt(GetSetting("Dranelix", "Options", "TtlForeColor", "-8689426"))
+        ADGTtlBackColor = CInt(GetSetting("Dranelix", "Options", "TtlBackColor", "-1644806"))
+        AAlternate = CBool(GetSetting("Dranelix", "Options", "Alternate", "True"))
+        AShowRowID = CBool(GetSetting("Dranelix", "Options", "ShowRowID", "True"))
+        CurrentDGFontName = GetSetting("Dranelix", "Options", "FontName", "")
+        CurrentDGFontStyle = GetSetting("Dranelix", "Options", "FontStyle", "Regular")
+        CurrentDGFontSize = GetSetting("Dranelix", "Options", "FontSize", "8")
+    End Sub
 End Module

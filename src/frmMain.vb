@@ -100,6 +100,37 @@ Public Class frmMain
 #End Region
 
 #Region " Options "
+
+    Private Sub frmMain_LoadOptions(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        ReadOptions()
+        ApplyOptions()
+    End Sub
+
+    Private Sub MenuToolsOptions_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuToolsOptions.Click
+        Dim frm As New frmOptions
+        frm.ShowDialog()
+        ' Read back from the settings, so Cancel also drops a font chosen in the dialog.
+        ReadOptions()
+        ApplyOptions()
+    End Sub
+
+    ''' <summary>
+    ''' Puts the option values on DataGrid1: font, the columns of a shown table, colours, editing.
+    ''' </summary>
+    Public Sub ApplyOptions()
+        If CurrentDGFontName <> "" Then DataGrid1.Font = New Font(CurrentDGFontName, CSng(Val(CurrentDGFontSize)), CType([Enum].Parse(GetType(FontStyle), CurrentDGFontStyle), FontStyle))
+        Dim targets As New ArrayList(DataGrid1.TableStyles)
+        targets.Add(DataGrid1)
+        For Each o As Object In targets
+            o.BackColor = Color.FromArgb(ADGBackColor)
+            o.ForeColor = Color.FromArgb(ADGForeColor)
+            o.AlternatingBackColor = Color.FromArgb(IIf(AAlternate, ADGAltBackColor, ADGBackColor))
+            o.HeaderBackColor = Color.FromArgb(ADGTtlBackColor)
+            o.HeaderForeColor = Color.FromArgb(ADGTtlForeColor)
+            o.ReadOnly = Not AAllowEdit
+        Next
+    End Sub
+
 #End Region
 
 #Region " Convert "

@@ -19,6 +19,56 @@ Public Class frmOptions
         AddHandler btnOk.Click, AddressOf btnOk_Click
     End Sub
 
+    Private Sub frmOptions_Load(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        ReadOptions()
+        frm.ApplyOptions()
+        DataGridFont = frm.DataGrid1.Font
+        chbConnList.Checked = AConnNoList
+        chbConnNever.Checked = AConnNever
+        chbEdit.Checked = AAllowEdit
+        chbFormat.Checked = AValidate
+        chbErrMsg.Checked = AReportErrors
+        chbMemo.Checked = AMemo
+        lstbDateTime.SelectedItem = ADTFormat
+        txbxDTDlmt.Text = ADTDelimiter
+        btnBackColor.BackColor = frm.StringToColor(CStr(ADGBackColor))
+        btnForeColor.BackColor = frm.StringToColor(CStr(ADGForeColor))
+        btnAltBackColor.BackColor = frm.StringToColor(CStr(ADGAltBackColor))
+        btnAltForeColor.BackColor = frm.StringToColor(CStr(ADGTtlForeColor))
+        btnTtlBackColor.BackColor = frm.StringToColor(CStr(ADGTtlBackColor))
+        chbAlter.Checked = AAlternate
+        chbRowID.Checked = AShowRowID
+        ' The boxes' handlers lock what the loaded values leave unused, also where a value did not change.
+        chbConnNever_CheckedChanged(chbConnNever, e)
+        chbEdit_CheckedChanged(chbEdit, e)
+        chbFormat_CheckedChanged(chbFormat, e)
+        chbAlter_CheckedChanged(chbAlter, e)
+    End Sub
+    Private Sub btnOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        SaveSetting("Dranelix", "Options", "ConnNever", CStr(chbConnNever.Checked))
+        SaveSetting("Dranelix", "Options", "ConnNoList", CStr(chbConnList.Checked))
+        SaveSetting("Dranelix", "Options", "AllowEdit", CStr(chbEdit.Checked))
+        SaveSetting("Dranelix", "Options", "Validate", CStr(chbFormat.Checked))
+        SaveSetting("Dranelix", "Options", "ReportErrors", CStr(chbErrMsg.Checked))
+        SaveSetting("Dranelix", "Options", "Memo", CStr(chbMemo.Checked))
+        If lstbDateTime.SelectedIndex >= 0 Then SaveSetting("Dranelix", "Options", "DTFormat", lstbDateTime.Text)
+        SaveSetting("Dranelix", "Options", "DTDelimiter", txbxDTDlmt.Text)
+        SaveSetting("Dranelix", "Options", "BackColor", CStr(btnBackColor.BackColor.ToArgb))
+        SaveSetting("Dranelix", "Options", "ForeColor", CStr(btnForeColor.BackColor.ToArgb))
+        SaveSetting("Dranelix", "Options", "AltBackColor", CStr(btnAltBackColor.BackColor.ToArgb))
+        SaveSetting("Dranelix", "Options", "TtlForeColor", CStr(btnAltForeColor.BackColor.ToArgb))
+        SaveSetting("Dranelix", "Options", "TtlBackColor", CStr(btnTtlBackColor.BackColor.ToArgb))
+        SaveSetting("Dranelix", "Options", "Alternate", CStr(chbAlter.Checked))
+        SaveSetting("Dranelix", "Options", "ShowRowID", CStr(chbRowID.Checked))
+        If CurrentDGFontName <> "" Then
+            SaveSetting("Dranelix", "Options", "FontName", CurrentDGFontName)
+            SaveSetting("Dranelix", "Options", "FontStyle", CurrentDGFontStyle)
+            SaveSetting("Dranelix", "Options", "FontSize", CurrentDGFontSize)
+        End If
+        ReadOptions()
+        Me.DialogResult = DialogResult.OK
+        Me.Close()
+    End Sub
     Private Sub btnCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCancel.Click
         Me.Close()
     End Sub
