@@ -94,6 +94,59 @@ Public Class frmMain
 #End Region
 
 #Region " Grid columns "
+
+    ''' <summary>
+    ''' A table put into DataGrid1 gets its table style, and its rows are written back while it shows.
+    ''' </summary>
+    Private Sub DataGrid1_DataSourceChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles DataGrid1.DataSourceChanged
+        Dim dt As DataTable = TryCast(DataGrid1.DataSource, DataTable)
+        If dt Is Nothing Then Exit Sub
+        ApplyOptions()
+        RemoveHandler dt.RowChanged, AddressOf GridRow_Changed
+        RemoveHandler dt.RowDeleted, AddressOf GridRow_Changed
+        AddHandler dt.RowChanged, AddressOf GridRow_Changed
+        AddHandler dt.RowDeleted, AddressOf GridRow_Changed
+    End Sub
+
+    ''' <summary>
+    ''' Gives DataGrid1 a table style for dt with a column of the fitting kind per field, set up by
+    ''' the options.
+    ''' </summary>
+    Public Sub SetGridColumns(ByVal dt As DataTable)
+        Dim ts As New DataGridTableStyle
+        ts.MappingName = dt.TableName
+        For Each dc As DataColumn In dt.Columns
+            Dim cs As DataGridColumnStyle = New DataGridTextBoxColumn
+            cs.MappingName = dc.ColumnName
+            cs.HeaderText = dc.ColumnName
+            cs.NullText = ""
+            If UCase(dc.ColumnName) = "ROWID" And Not AShowRowID Then cs.Width = 0
+            ts.GridColumnStyles.Add(cs)
+        Next
+        DataGrid1.TableStyles.Clear()
+        DataGrid1.TableStyles.Add(ts)
+    End Sub
+
+    ''' <summary>
+    ''' Writes a row that the user added, changed or deleted back to the database table shown.
+    ''' </summary>
+    Private Sub GridRow_Changed(ByVal sender As Object, ByVal e As DataRowChangeEventArgs)
+        If CurTableName = "" Or Not AAllowEdit Or Not (e.Action = DataRowAction.Add Or e.Action = DataRowAction.Change Or e.Action = DataRowAction.Delete) Then Exit Sub
+        Try
+            Dim da As Common.DbDataAdapter
+            If strConnKind = "ODBC" Then
+                da = New Odbc.OdbcDataAdapter("SELECT * FROM " & CurTableName, strConnect)
+                Dim cb As New Odbc.OdbcCommandBuilder(da)
+            Else
+                da = New OleDb.OleDbDataAdapter("SELECT * FROM " & CurTableName, strConnect)
+                Dim cb As New OleDb.OleDbCommandBuilder(da)
+            End If
+            da.Update(New DataRow() {e.Row})
+        Catch ex As Exception
+            MessageBox.Show("Cannot save the row to " & CurTableName & ControlChars.Lf & ex.Message, "Dranelix", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        End Try
+    End Sub
+
 #End Region
 
 #Region " Filter "
@@ -119,6 +172,7 @@ Public Class frmMain
     ''' </summary>
     Public Sub ApplyOptions()
         If CurrentDGFontName <> "" Then DataGrid1.Font = New Font(CurrentDGFontName, CSng(Val(CurrentDGFontSize)), CType([Enum].Parse(GetType(FontStyle), CurrentDGFontStyle), FontStyle))
+        If TypeOf DataGrid1.DataSource Is DataTable Then SetGridColumns(DataGrid1.DataSource)
         Dim targets As New ArrayList(DataGrid1.TableStyles)
         targets.Add(DataGrid1)
         For Each o As Object In targets
