@@ -10,6 +10,13 @@ Public MustInherit Class DataGridControlColumn
     Private Changed As Boolean
     Private Loading As Boolean
 
+    ''' <summary>The control that holds the cell as text (the box of a NumericBox or DateTimeBox).</summary>
+    Public ReadOnly Property Editor() As Control
+        Get
+            Return Entry
+        End Get
+    End Property
+
     Protected Sub Hosts(ByVal hostControl As Control, Optional ByVal entryControl As Control = Nothing)
         Host = hostControl
         Entry = IIf(entryControl Is Nothing, hostControl, entryControl)

@@ -20,10 +20,15 @@ Public Class DataGridDateTimeColumn
         AddHandler DTBox.AMPM.TextChanged, AddressOf Entry_TextChanged
     End Sub
 
+    ''' <summary>The format with the box's delimiter between the parts of a date.</summary>
+    Private Function Pattern() As String
+        Return Fmt.Replace("/", "\" & DTBox.box.DelimiterChar)
+    End Function
+
     Protected Overrides Function FormatValue(ByVal value As Object) As String
         If TypeOf value Is TimeSpan Then value = Date.MinValue.Add(value)
         If Not TypeOf value Is Date Then Return MyBase.FormatValue(value)
-        Return CDate(value).ToString(Fmt, Globalization.CultureInfo.InvariantCulture)
+        Return CDate(value).ToString(Pattern(), Globalization.CultureInfo.InvariantCulture)
     End Function
 
     Protected Overrides Sub ShowValue(ByVal value As Object)
@@ -38,7 +43,7 @@ Public Class DataGridDateTimeColumn
     Protected Overrides Function ParseText(ByVal text As String, ByVal oldValue As Object) As Object
         If text = "" Then Return DBNull.Value
         If Fmt.EndsWith(" tt") Then text &= " " & DTBox.AMPM.Text
-        Dim d As Date = Date.ParseExact(text, Fmt, Globalization.CultureInfo.InvariantCulture)
+        Dim d As Date = Date.ParseExact(text, Pattern(), Globalization.CultureInfo.InvariantCulture)
         If IsTime And PropertyDescriptor.PropertyType Is GetType(TimeSpan) Then Return d.TimeOfDay
         If IsTime And TypeOf oldValue Is Date Then Return CDate(oldValue).Date.Add(d.TimeOfDay)
         Return d

@@ -182,7 +182,25 @@ Public Class frmMain
         Dim ts As New DataGridTableStyle
         ts.MappingName = dt.TableName
         For Each dc As DataColumn In dt.Columns
-            Dim cs As DataGridColumnStyle = New DataGridTextBoxColumn
+            Dim cs As DataGridColumnStyle
+            Dim kind As Integer = XlsColDataType(dc.DataType.Name)
+            If kind = 5 Then
+                cs = New DataGridCheckColumn With {.TrueValue = True, .FalseValue = False}
+            ElseIf kind = 2 And AValidate Then
+                cs = New DataGridDateTimeColumn([Enum].Parse(GetType(DateTimeTextBox.Stencils), Replace(ADTFormat, " ", "")))
+            ElseIf kind >= 3 And AValidate Then
+                cs = New DataGridNumericColumn(dc.DataType.Name Like "*Int*", False, False, 0, 0, 0, 0)
+            Else
+                cs = New DataGridTextEditColumn
+                ' A long text is edited in the memo window (DataGrid1_DoubleClick), not in the cell.
+                cs.ReadOnly = AMemo And kind < 2 And IsLongText(dc)
+            End If
+            If TypeOf cs Is DataGridNumericColumn Or TypeOf cs Is DataGridDateTimeColumn Then
+                Dim box As Object = CType(cs, DataGridControlColumn).Editor
+                box.ErrMessageVisible = AReportErrors
+                ' Times keep their ":".
+                If kind = 2 AndAlso box.Stencil < DateTimeTextBox.Stencils.HHMMSS24 And ADTDelimiter <> "" Then box.DelimiterChar = ADTDelimiter
+            End If
             cs.MappingName = dc.ColumnName
             cs.HeaderText = dc.ColumnName
             cs.NullText = ""
@@ -191,6 +209,36 @@ Public Class frmMain
         Next
         DataGrid1.TableStyles.Clear()
         DataGrid1.TableStyles.Add(ts)
+    End Sub
+
+    ''' <summary>
+    ''' A text field too long for a cell: over 255 characters by its size, or, where the size is
+    ''' unknown, by a value (or a value of more than one line).
+    ''' </summary>
+    Private Function IsLongText(ByVal dc As DataColumn) As Boolean
+        If dc.MaxLength > 0 Then Return dc.MaxLength > 255
+        For Each dr As DataRow In dc.Table.Rows
+            If dr.RowState <> DataRowState.Deleted AndAlso (Len(dr(dc).ToString) > 255 Or InStr(dr(dc).ToString, vbLf) > 0) Then Return True
+        Next
+        Return False
+    End Function
+
+    ''' <summary>
+    ''' A double click on a long text cell edits it in the memo window (Options).
+    ''' </summary>
+    Private Sub DataGrid1_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles DataGrid1.DoubleClick
+        If DataGrid1.ReadOnly Or DataGrid1.TableStyles.Count = 0 Or DataGrid1.CurrentRowIndex < 0 Then Exit Sub
+        Dim cs As DataGridColumnStyle = DataGrid1.TableStyles(0).GridColumnStyles(DataGrid1.CurrentCell.ColumnNumber)
+        If Not (TypeOf cs Is DataGridTextEditColumn And cs.ReadOnly) Then Exit Sub
+        Dim drv As DataRowView = BindingContext(DataGrid1.DataSource).Current
+        Dim frm As New frmMemo
+        frm.Text = cs.HeaderText
+        frm.txtMemo.Text = drv(cs.MappingName).ToString
+        If frm.ShowDialog(Me) = DialogResult.OK Then
+            drv(cs.MappingName) = frm.txtMemo.Text
+            drv.EndEdit()
+        End If
+        frm.Dispose()
     End Sub
 
     ''' <summary>

@@ -236,6 +236,10 @@ Public Class frmOpenDB
       SQLFreeHandle(1, hEnv)
     End If
     rbOracle.Checked = True
+    ' Options: no offer to save the connection info, no stored connections list.
+    chbSaveInfo.Visible = Not AConnNever
+    chbSaveInfo.Checked = chbSaveInfo.Checked And Not AConnNever
+    btnConnections.Visible = Not AConnNoList
   End Sub
 
   Private Sub ListBox1_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs)

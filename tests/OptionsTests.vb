@@ -83,4 +83,72 @@ Public Class OptionsTests
         Assert.True(main.DataGrid1.ReadOnly)
         Assert.True(main.DataGrid1.TableStyles(0).ReadOnly)
     End Sub
+
+    <Fact>
+    Public Sub DateFormatOptionSetsTheDateColumnStencil()
+        Dim main As New frmMain
+        main.DataGrid1.DataSource = ShownTable()
+        OnDialog(Of frmOptions)(Sub(f)
+                                    ' Validation, which hosts the date box, needs editing on.
+                                    f.chbEdit.Checked = True
+                                    f.chbFormat.Checked = True
+                                    f.lstbDateTime.SelectedItem = "YYYY MM DD"
+                                    f.txbxDTDlmt.Text = "-"
+                                    f.btnOk.PerformClick()
+                                End Sub)
+        main.MenuToolsOptions.PerformClick()
+        Dim box As DateTimeTextBox = CType(main.DataGrid1.TableStyles(0).GridColumnStyles("sold"), DataGridDateTimeColumn).Editor
+        Assert.Equal(DateTimeTextBox.Stencils.YYYYMMDD, box.Stencil)
+        Assert.Equal("-", box.DelimiterChar)
+    End Sub
+
+    <Fact>
+    Public Sub NeverSaveConnectionInfoHidesTheSaveBox()
+        Dim opt As New frmOptions
+        opt.Show()
+        opt.chbConnNever.Checked = True
+        opt.btnOk.PerformClick()
+        Dim dlg As New frmOpenDB
+        dlg.chbSaveInfo.Checked = True
+        dlg.Show()
+        Assert.False(dlg.chbSaveInfo.Visible)
+        Assert.False(dlg.chbSaveInfo.Checked)
+        ' Never saving also drops the stored connections list.
+        Assert.False(dlg.btnConnections.Visible)
+        dlg.Close()
+    End Sub
+
+    <Fact>
+    Public Sub EditedOdbcRowsAreWrittenBackToTheTable()
+        Dim dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "dranelix-grid-" & Guid.NewGuid.ToString("N"))
+        IO.Directory.CreateDirectory(dir)
+        IO.File.WriteAllText(IO.Path.Combine(dir, "odbc.ini"), "[GridTest]" & vbLf & "Driver=SQLite3" & vbLf & "Database=" & IO.Path.Combine(dir, "t.db") & vbLf)
+        Environment.SetEnvironmentVariable("ODBCINI", IO.Path.Combine(dir, "odbc.ini"))
+        Dim cn As New Odbc.OdbcConnection("DSN=GridTest")
+        cn.Open()
+        For Each sql As String In {"CREATE TABLE items (id INTEGER PRIMARY KEY, name TEXT, price REAL)", _
+                                   "INSERT INTO items VALUES (1, 'tea', 2.5)", "INSERT INTO items VALUES (2, 'jam', 4)"}
+            Call New Odbc.OdbcCommand(sql, cn).ExecuteNonQuery()
+        Next
+        SaveSetting("Dranelix", "Options", "AllowEdit", "True")
+        ReadOptions()
+        strConnKind = "ODBC"
+        strConnect = "DSN=GridTest"
+        Dim main As New frmMain
+        main.LoadTable("items")
+        Dim dt As DataTable = main.DataGrid1.DataSource
+        Dim drv As DataRowView = main.BindingContext(dt).Current
+        drv.BeginEdit()
+        drv("price") = 3.25
+        drv.EndEdit()
+        dt.Rows.Add(3, "figs", 6)
+        dt.Rows(1).Delete()
+        Dim da As New Odbc.OdbcDataAdapter("SELECT id, name, price FROM items ORDER BY id", cn)
+        Dim saved As New DataTable
+        da.Fill(saved)
+        cn.Close()
+        Assert.Equal(2, saved.Rows.Count)
+        Assert.Equal(3.25, saved.Rows(0)("price"))
+        Assert.Equal("figs", saved.Rows(1)("name"))
+    End Sub
 End Class
