@@ -205,6 +205,7 @@ Public Class frmMain
             cs.HeaderText = dc.ColumnName
             cs.NullText = ""
             If UCase(dc.ColumnName) = "ROWID" And Not AShowRowID Then cs.Width = 0
+            If TypeOf cs Is DataGridDateTimeColumn Then cs.Width = Math.Max(DataGrid1.PreferredColumnWidth, TextRenderer.MeasureText("00/00/0000 ", DataGrid1.Font).Width)
             ts.GridColumnStyles.Add(cs)
         Next
         DataGrid1.TableStyles.Clear()
