@@ -2,6 +2,12 @@ Imports Microsoft.Win32
 Partial Public Class frmInstall
     Public curAppName, CellV, CellT, CellN As String, Demo As Boolean, formFront As String
 
+    Public Sub New()
+        MyBase.New()
+        InitializeComponent()
+        AddHandler MyBase.Load, AddressOf frmInstall_Load
+    End Sub
+
     Private Sub frmInstall_Load(ByVal sender As Object, ByVal e As System.EventArgs)
         Me.Text = curAppName & " Legalization"
         Label1.Text = CellT & curAppName & "  and has become a possessor  of  the  software."
@@ -42,6 +48,36 @@ Partial Public Class frmInstall
     Private Sub Button1_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button1.Click
         Me.Close()
     End Sub
+
+    ''' <summary>
+    ''' Registers only when the typed name matches the licensee name given (CellN); the name and the
+    ''' version code are then stored under HKCU\Software\curAppName.
+    ''' </summary>
+    Private Sub Button2_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button2.Click
+        If CellN = "" OrElse Not FuzzyMatch(Trim(TextBox1.Text), CellN) Then
+            MessageBox.Show("The name does not match the licence of " & curAppName & ". The program stays unregistered.", _
+                Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Warning)
+            Return
+        End If
+        Dim key As RegistryKey = Registry.CurrentUser.CreateSubKey("Software\" & curAppName)
+        key.SetValue("Name", Trim(TextBox1.Text))
+        key.SetValue("Code", NumToBull(CellV))
+        key.Close()
+        GlobModl.restricted = Demo
+        Me.Close()
+    End Sub
+
+    ''' <summary>
+    ''' True when the stored registration matches the licensee name given (CellN) and the version
+    ''' code; with no licensee name given nothing is verified.
+    ''' </summary>
+    Public Function Registered() As Boolean
+        If CellN = "" Then Return False
+        Dim key As RegistryKey = Registry.CurrentUser.OpenSubKey("Software\" & curAppName)
+        If key Is Nothing Then Return False
+        Registered = FuzzyMatch(CStr(key.GetValue("Name", "")), CellN) And CStr(key.GetValue("Code", "")) = NumToBull(CellV)
+        key.Close()
+    End Function
 
     Private Sub TextBox1_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles TextBox1.KeyDown
         ' Enter in the name box acts as pressing Ok.

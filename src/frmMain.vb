@@ -13,6 +13,7 @@ Public Class frmMain
     ''' The splash shows once, before the main window is used.
     ''' </summary>
     Private Sub frmMain_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        ReadRegistration()
         Dim frm As New frmFront
         frm.ShowDialog()
     End Sub
@@ -109,12 +110,51 @@ Public Class frmMain
 #End Region
 
 #Region " Relations "
+
+    ''' <summary>The relations diagram reads the Oracle dictionary, so it needs an Oracle connection.</summary>
+    Private Sub MenuData_Popup(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuData.Popup
+        MenuDataRelations.Enabled = (GlobModl.strConnKind = "Oracle")
+    End Sub
+
+    Private Sub MenuDataRelations_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuDataRelations.Click
+        Dim frm As New frmRelations
+        frm.Show()
+    End Sub
+
 #End Region
 
 #Region " Print "
 #End Region
 
 #Region " Registration "
+
+    ''' <summary>The registration form for this program (no licensee name is known to it).</summary>
+    Private Function NewInstall() As frmInstall
+        Dim frm As New frmInstall
+        frm.curAppName = "Dranelix"
+        frm.CellT = "Please enter your name or name of person who  has bought  the  "
+        frm.CellV = "1.0"
+        Return frm
+    End Function
+
+    ''' <summary>Restricted unless the stored registration is verified.</summary>
+    Private Sub ReadRegistration()
+        Dim frm As frmInstall = NewInstall()
+        GlobModl.restricted = Not frm.Registered()
+        frm.Dispose()
+    End Sub
+
+    ''' <summary>Opens the registration form (also used by frmRegister).</summary>
+    Public Sub ShowInstall()
+        Dim frm As frmInstall = NewInstall()
+        frm.ShowDialog()
+        frm.Dispose()
+    End Sub
+
+    Private Sub MenuHelpRegister_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuHelpRegister.Click
+        ShowInstall()
+    End Sub
+
 #End Region
 
 End Class

@@ -31,6 +31,85 @@ Public Class frmRelations
         AddHandler MyBase.Load, AddressOf frmRelations_Load
     End Sub
 
+    ''' <summary>
+    ''' One window per table of the schema, on a grid of 80 x 90 cells (three cells per window),
+    ''' each with its constraints loaded, in front of the background that draws the links.
+    ''' </summary>
+    Private Sub frmRelations_Load(ByVal sender As Object, ByVal e As System.EventArgs)
+        curDBDir = GlobModl.strConnect
+        Dim dstbl As New DataTable
+        Dim conn As OleDb.OleDbConnection
+        Try
+            conn = New OleDb.OleDbConnection(curDBDir)
+            conn.Open()
+            Dim cmd As New OleDb.OleDbCommand("select table_name from all_tables where owner=? order by table_name", conn)
+            cmd.CommandType = CommandType.Text
+            cmd.Parameters.AddWithValue("?", If(GlobModl.curSchema, String.Empty))
+            Dim dadpr As New OleDb.OleDbDataAdapter(cmd)
+            dadpr.Fill(dstbl)
+            dadpr.Dispose()
+        Catch ex As Exception
+            MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Warning)
+        End Try
+        Try
+            conn.Close()
+        Catch ex4 As Exception
+        End Try
+        frmBackgrnd.MdiParent = Me
+        frmBackgrnd.Show()
+        Dim wins As New ArrayList
+        Dim n, m As Integer
+        For Each dr As DataRow In dstbl.Rows
+            tvwData = AddTableWindow(dr("TABLE_NAME").ToString, n, m)
+            AddConstraints(tvwData, n, m)
+            wins.Add(tvwData.Parent)
+            n += 3
+            If 80 * n + 170 > Me.ClientSize.Width Then
+                n = 0
+                m += 3
+            End If
+        Next
+        ' A link's referenced end is set once that window moves, so each window in turn takes its
+        ' place again (referenced windows made earlier come first).
+        For Each frm As Form In wins
+            frmRelations_ChildResize(frm, EventArgs.Empty)
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' A table's window at grid cell (n, m), named with the 13-character prefix the handlers cut,
+    ''' with its tree of the four branches whose tags the handlers read.
+    ''' </summary>
+    Friend Function AddTableWindow(ByVal table As String, ByVal n As Integer, ByVal m As Integer) As TreeView
+        Dim frm As New Form
+        frm.Name = "frmRelations_" & table
+        frm.Text = table
+        frm.MdiParent = Me
+        frm.StartPosition = FormStartPosition.Manual
+        frm.SetBounds(80 * n + 10, 90 * m + 10, 160, 170)
+        Dim tv As New TreeView
+        tv.Dock = DockStyle.Fill
+        Dim root As TreeNode = tv.Nodes.Add(table)
+        For Each branch As String In New String() {"Fields", "Constraints", "Indexes", "Properties"}
+            root.Nodes.Add(branch).Tag = branch & ":" & table
+        Next
+        root.Expand()
+        AddHandler tv.AfterSelect, AddressOf tvwData_AfterSelect
+        frm.Controls.Add(tv)
+        AddHandler frm.Move, AddressOf frmRelations_ChildResize
+        AddHandler frm.Resize, AddressOf frmRelations_ChildResize
+        AddHandler frm.Closed, AddressOf frmRelations_ChildClose
+        frm.Show()
+        Return tv
+    End Function
+
+    Private Sub frmRelations_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs)
+        For Each frm As Form In Me.MdiChildren
+            If frm IsNot frmBackgrnd Then frm.Close()
+        Next
+        frmBackgrnd.Close()
+    End Sub
+
 	Private Sub frmRelations_ChildResize(ByVal sender As Object, ByVal e As System.EventArgs)
 		FormChg = True
 		Dim ChildForm As New System.Windows.Forms.Form
