@@ -1,3 +1,6 @@
+' Windows Forms under Mono is not safe on several threads at once: test classes run one after another.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
 Public Class RegistrationTests
     ''' <summary>
     ''' No licensee name is given (there is no licence), so every name is refused with a message.
