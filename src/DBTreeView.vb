@@ -54,6 +54,7 @@ Public Class DBTreeView
     Private xmldscopied As DataSet = Nothing
     Private xmldscellint As Integer
     Private tmpstrFind As String = ""
+    Private blnFound As Boolean = False
     Private ms As Integer = 0
 
     Public Property DataSet() As DataSet
