@@ -53,6 +53,7 @@ Partial Class DBTreeView
         '
         Me.DBtrVw.Name = "DBtrVw"
         Me.DBtrVw.ItemHeight = 13
+        Me.DBtrVw.Dock = System.Windows.Forms.DockStyle.Fill
 
         Me.TreeTextBox = New System.Windows.Forms.RichTextBox()
         Me.TextBoxLabel = New System.Windows.Forms.Label()
@@ -86,6 +87,8 @@ Partial Class DBTreeView
         Me.dlgFont = New System.Windows.Forms.FontDialog()
 
         Me.Controls.AddRange(New System.Windows.Forms.Control() {Me.HideXMLTree, Me.TreeTextBox, Me.TextBoxLabel, Me.TopPanel, Me.BottomPanel, Me.DBtrVw})
+        ' The tree fills what the top and bottom panels leave, below the floating editor in z-order.
+        Me.Controls.SetChildIndex(Me.DBtrVw, 3)
         '
         'TreeTextBox
         '

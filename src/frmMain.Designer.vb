@@ -40,6 +40,7 @@ Partial Class frmMain
     Friend WithEvents pnlLeft As System.Windows.Forms.Panel
     Friend WithEvents Splitter1 As System.Windows.Forms.Splitter
     Friend WithEvents DataGrid1 As System.Windows.Forms.DataGrid
+    Friend WithEvents DBTreeView1 As Dranelix.DBTreeView
 
     <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
         Me.components = New System.ComponentModel.Container()
@@ -69,6 +70,7 @@ Partial Class frmMain
         Me.pnlLeft = New System.Windows.Forms.Panel()
         Me.Splitter1 = New System.Windows.Forms.Splitter()
         Me.DataGrid1 = New System.Windows.Forms.DataGrid()
+        Me.DBTreeView1 = New Dranelix.DBTreeView()
         CType(Me.DataGrid1, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.SuspendLayout()
         '
@@ -141,11 +143,17 @@ Partial Class frmMain
         '
         'pnlLeft
         '
+        Me.pnlLeft.Controls.Add(Me.DBTreeView1)
         Me.pnlLeft.Dock = System.Windows.Forms.DockStyle.Left
         Me.pnlLeft.Location = New System.Drawing.Point(0, 0)
         Me.pnlLeft.Name = "pnlLeft"
         Me.pnlLeft.Size = New System.Drawing.Size(220, 473)
         Me.pnlLeft.TabIndex = 0
+        '
+        'DBTreeView1
+        '
+        Me.DBTreeView1.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.DBTreeView1.Name = "DBTreeView1"
         '
         'Splitter1
         '
