@@ -34,12 +34,12 @@ Public Class frmMain
                 Return 1
             Case "DATETIME", "DATE", "TIMESTAMP"
                 Return 2
-            Case "DECIMAL", "NUMBER", "NUMERIC"
+            Case "DECIMAL", "NUMBER", "NUMERIC", "FLOAT"
                 Return 3
             Case "BOOLEAN"
                 Return 5
             Case "BYTE", "SBYTE", "INT16", "INT32", "INT64", "UINT16", "UINT32", "UINT64", "SINGLE", "DOUBLE", _
-                 "INT", "INTEGER", "SMALLINT", "DOUBLE PRECISION", "REAL", "FLOAT"
+                 "INT", "INTEGER", "SMALLINT", "DOUBLE PRECISION", "REAL"
                 Return 6
             Case Else
                 Return 0
@@ -106,19 +106,26 @@ Public Class frmMain
                     LoadTable(frm.txbxConnStr.Text.Trim)
                 End If
             Else
-                ' The user's tables, listed beside the grid.
-                Dim sql As String = "SELECT table_name FROM user_tables ORDER BY table_name"
-                If strConnKind = "SQLServer" Then sql = "SELECT table_name FROM information_schema.tables WHERE table_type = 'BASE TABLE' ORDER BY table_name"
-                Dim dt As DataTable = GetData(sql)
-                If Not dt Is Nothing Then
-                    For Each dr As DataRow In dt.Rows
-                        lstTables.Items.Add(dr(0))
-                    Next
-                End If
-                lstTables.BringToFront()
+                LoadTablesList()
             End If
         End If
         frm.Dispose()
+    End Sub
+
+    ''' <summary>
+    ''' The user's tables, listed beside the grid.
+    ''' </summary>
+    Private Sub LoadTablesList()
+        lstTables.Items.Clear()
+        Dim sql As String = "SELECT table_name FROM user_tables ORDER BY table_name"
+        If strConnKind = "SQLServer" Then sql = "SELECT table_name FROM information_schema.tables WHERE table_type = 'BASE TABLE' ORDER BY table_name"
+        Dim dt As DataTable = GetData(sql)
+        If Not dt Is Nothing Then
+            For Each dr As DataRow In dt.Rows
+                lstTables.Items.Add(dr(0))
+            Next
+        End If
+        lstTables.BringToFront()
     End Sub
 
     Private Sub lstTables_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles lstTables.SelectedIndexChanged
@@ -189,6 +196,36 @@ Public Class frmMain
 #End Region
 
 #Region " Table design "
+
+    Private Sub MenuData_Popup(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuData.Popup
+        ' Table design speaks Oracle's SQL.
+        MenuDataTableDesign.Enabled = strConnKind = "Oracle" AndAlso lstTables.SelectedIndex >= 0
+        MenuDataCreateTable.Enabled = strConnKind = "Oracle"
+    End Sub
+
+    Private Sub MenuDataTableDesign_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuDataTableDesign.Click
+        OpenTableDesign(lstTables.SelectedItem.ToString, False)
+    End Sub
+
+    Private Sub MenuDataCreateTable_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuDataCreateTable.Click
+        Dim name As String = Trim(InputBox("Name of the new table:", "Create Table"))
+        If name <> "" Then OpenTableDesign(UCase(RightFieldNameOracle(name)), True)
+    End Sub
+
+    Private Sub OpenTableDesign(ByVal name As String, ByVal create As Boolean)
+        Dim frm As New frmTableDesign
+        frm.TableName = name
+        frm.strConnect = strConnect
+        frm.bCreateTable = create
+        frm.ShowDialog()
+        If frm.Updated Then
+            Dim shown As String = CurTableName
+            LoadTablesList()
+            If shown <> "" Then LoadTable(shown)
+        End If
+        frm.Dispose()
+    End Sub
+
 #End Region
 
 #Region " Relations "
