@@ -45,6 +45,29 @@ Public Class Grid
         End Get
     End Property
     ''' <summary>
+    ''' A picture of what dg shows of dt: a cell for each value at the grid's cell bounds, a header
+    ''' for each column, the caption and the colours (black and white when BlackWhite is set).
+    ''' </summary>
+    Public Sub New(ByVal dg As DataGrid, ByVal dt As DataTable, ByVal BlackWhite As Boolean)
+        Me.BlackWhite = BlackWhite
+        sFont = dg.Font
+        sHeaderFont = dg.HeaderFont
+        rowCount = dt.Rows.Count
+        cols = dt.Columns.Count
+        SetStyles_fromDg(dg, dt)
+        ReDim Cells(rowCount - 1, cols - 1)
+        ReDim Headers(cols)
+        Dim i, j As Integer
+        For i = 0 To rowCount - 1
+            For j = 0 To cols - 1
+                Cells(i, j) = New Cell(i, j, sFont, dg.TableStyles(0).GridColumnStyles(j).Alignment, _
+                    RectangleF.op_Implicit(dg.GetCellBounds(i, j)), dt.Rows(i)(j).ToString)
+            Next
+        Next
+        setheaders(dg, dt)
+        DgTbleStylePropSgn(dg)
+    End Sub
+    ''' <summary>
     ''' Out-of-range indexes return Nothing on read and are ignored on write. Cells must be
     ''' allocated first, or GetUpperBound throws.
     ''' </summary>

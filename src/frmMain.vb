@@ -112,6 +112,97 @@ Public Class frmMain
 #End Region
 
 #Region " Print "
+
+    Private PrintTable As DataTable
+    Private PrintGrid As Grid
+    Private PrintRow As Integer
+
+    ''' <summary>
+    ''' A document printing what DataGrid1 shows, or Nothing when it shows no table or no rows.
+    ''' </summary>
+    Private Function NewGridDocument() As Printing.PrintDocument
+        Dim src As Object = DataGrid1.DataSource
+        If TypeOf src Is DataSet Then src = CType(src, DataSet).Tables(DataGrid1.DataMember)
+        If TypeOf src Is DataView Then src = CType(src, DataView).Table
+        PrintTable = TryCast(src, DataTable)
+        If PrintTable Is Nothing OrElse PrintTable.Rows.Count = 0 Then Return Nothing
+        Dim doc As New Printing.PrintDocument
+        doc.DocumentName = DataGrid1.CaptionText
+        AddHandler doc.BeginPrint, AddressOf GridDocument_BeginPrint
+        AddHandler doc.PrintPage, AddressOf GridDocument_PrintPage
+        Return doc
+    End Function
+
+    Private Sub MenuFilePrintPreview_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuFilePrintPreview.Click
+        Dim doc As Printing.PrintDocument = NewGridDocument()
+        If doc Is Nothing Then Exit Sub
+        Dim dlg As New PrintPreviewDialog
+        dlg.Document = doc
+        dlg.ShowDialog(Me)
+    End Sub
+
+    Private Sub MenuFilePrint_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuFilePrint.Click
+        Dim doc As Printing.PrintDocument = NewGridDocument()
+        If doc Is Nothing Then Exit Sub
+        Dim dlg As New PrintDialog
+        dlg.Document = doc
+        If dlg.ShowDialog(Me) = DialogResult.OK Then doc.Print()
+    End Sub
+
+    ''' <summary>
+    ''' The picture of the grid is taken as printing begins, in black and white for a printer without colour.
+    ''' </summary>
+    Private Sub GridDocument_BeginPrint(ByVal sender As Object, ByVal e As Printing.PrintEventArgs)
+        PrintGrid = New Grid(DataGrid1, PrintTable, Not CType(sender, Printing.PrintDocument).DefaultPageSettings.Color)
+        PrintRow = 0
+    End Sub
+
+    ''' <summary>
+    ''' Each page has the caption, the headers and as many rows as fit; columns keep the grid's widths.
+    ''' </summary>
+    Private Sub GridDocument_PrintPage(ByVal sender As Object, ByVal e As Printing.PrintPageEventArgs)
+        Dim gr As Grid = PrintGrid, j As Integer
+        Dim x0 As Single = e.MarginBounds.Left, y As Single = e.MarginBounds.Top
+        Dim left0 As Single = gr(0, 0).X
+        Dim lastCell As Cell = gr(0, gr.Columns - 1)
+        Using pen As New Pen(gr.LineColor)
+            If gr.CaptionText <> "" Then
+                Dim h As Single = gr.CaptionFont.GetHeight(e.Graphics) + 6
+                PrintBox(e.Graphics, gr.CaptionText, gr.CaptionFont, HorizontalAlignment.Left, _
+                    New RectangleF(x0, y, lastCell.X + lastCell.Width - left0, h), gr.CaptionBackColor, gr.CaptionForeColor, pen)
+                y += h
+            End If
+            For j = 0 To gr.Columns - 1
+                PrintBox(e.Graphics, gr(j).Text, gr(j).Font, gr(j).Alignment, New RectangleF(x0 + gr(0, j).X - left0, y, _
+                    gr(0, j).Width, gr(j).Height), gr.HeaderBackColor, gr.HeaderForeColor, pen)
+            Next
+            y += gr(0).Height
+            Do While PrintRow < gr.Rows AndAlso y + gr(PrintRow, 0).Height <= e.MarginBounds.Bottom
+                For j = 0 To gr.Columns - 1
+                    Dim c As Cell = gr(PrintRow, j)
+                    PrintBox(e.Graphics, c.Text, c.Font, c.Alignment, New RectangleF(x0 + c.X - left0, y, c.Width, c.Height), _
+                        IIf(PrintRow Mod 2 = 1, gr.AlternatingBackColor, gr.BackColor), gr.ForeColor, pen)
+                Next
+                y += gr(PrintRow, 0).Height
+                PrintRow += 1
+            Loop
+        End Using
+        e.HasMorePages = PrintRow < gr.Rows
+    End Sub
+
+    Private Sub PrintBox(ByVal g As Graphics, ByVal text As String, ByVal font As Font, ByVal align As HorizontalAlignment, _
+        ByVal r As RectangleF, ByVal back As Color, ByVal fore As Color, ByVal pen As Pen)
+        Dim sf As New StringFormat(StringFormatFlags.NoWrap)
+        sf.Alignment = New StringAlignment() {StringAlignment.Near, StringAlignment.Far, StringAlignment.Center}(align)
+        sf.LineAlignment = StringAlignment.Center
+        sf.Trimming = StringTrimming.EllipsisCharacter
+        Using b As New SolidBrush(back), f As New SolidBrush(fore)
+            g.FillRectangle(b, r)
+            g.DrawString(text, font, f, r, sf)
+        End Using
+        g.DrawRectangle(pen, r.X, r.Y, r.Width, r.Height)
+    End Sub
+
 #End Region
 
 #Region " Registration "
