@@ -64,7 +64,7 @@ Public Class XmlTests
         Assert.NotNull(Child(ann, "Ann"))
         Assert.NotNull(Child(Child(ann, "order", 1), "Ink"))
         Assert.NotNull(Child(Child(Child(root, "customer", 1), "order"), "Cap"))
-        Assert.Same(frm.DBTreeView1.DataSet, frm.DataGrid1.DataSource)
+        Assert.Same(frm.DBTreeView1.DataSet.Tables("customer"), frm.DataGrid1.DataSource)
     End Sub
 
     <Fact>
@@ -98,7 +98,7 @@ Public Class XmlTests
         Assert.Equal("Pen", orders.Rows(3)("item"))
         Assert.Equal(1, orders.Rows(3)("customer_Id"))
         Assert.Equal(2, tree.DataSet.Tables("customer").Rows(1).GetChildRows("customer_order").Length)
-        Assert.Same(tree.DataSet, frm.DataGrid1.DataSource)
+        Assert.Same(tree.DataSet.Tables("customer"), frm.DataGrid1.DataSource)
 
         ' Delete Ann's second order (the inserted empty one).
         root = tree.TreeView.Nodes(0)
