@@ -35,12 +35,12 @@ Public Class frmMain
                 Return 1
             Case "DATETIME", "DATE", "TIMESTAMP"
                 Return 2
-            Case "DECIMAL", "NUMBER", "NUMERIC"
+            Case "DECIMAL", "NUMBER", "NUMERIC", "FLOAT"
                 Return 3
             Case "BOOLEAN"
                 Return 5
             Case "BYTE", "SBYTE", "INT16", "INT32", "INT64", "UINT16", "UINT32", "UINT64", "SINGLE", "DOUBLE", _
-                 "INT", "INTEGER", "SMALLINT", "DOUBLE PRECISION", "REAL", "FLOAT"
+                 "INT", "INTEGER", "SMALLINT", "DOUBLE PRECISION", "REAL"
                 Return 6
             Case Else
                 Return 0
@@ -89,9 +89,208 @@ Public Class frmMain
 #End Region
 
 #Region " XML documents "
+
+    ''' <summary>The file of the XML document in DBTreeView1 ("" when none is open or it was never saved).</summary>
+    Public XmlFileName As String = ""
+    Private WithEvents XmlTreeView As TreeView
+
+    Private Sub XmlDocuments_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        MainMenu1.MenuItems.Add(1, DBTreeView1.MenuItemEdit)
+    End Sub
+
+    ''' <summary>
+    ''' Reads the document into a DataSet, its header (what comes before the root element) into
+    ''' the tree's TopStrings, and shows it in the tree and the grid.
+    ''' </summary>
+    Public Sub OpenXml(ByVal fileName As String)
+        Dim xds As New DataSet
+        xds.ReadXml(fileName)
+        Dim header As New System.Collections.Generic.List(Of String)
+        Dim rdr As New System.Xml.XmlTextReader(fileName)
+        rdr.XmlResolver = Nothing
+        Do While rdr.Read() AndAlso rdr.NodeType <> System.Xml.XmlNodeType.Element
+            Select Case rdr.NodeType
+                Case System.Xml.XmlNodeType.XmlDeclaration, System.Xml.XmlNodeType.ProcessingInstruction
+                    header.Add("PI^1^" & rdr.Name & "^2^" & rdr.Value & "^3^")
+                Case System.Xml.XmlNodeType.Comment
+                    header.Add("Comment^1^^2^" & rdr.Value & "^3^")
+                Case System.Xml.XmlNodeType.DocumentType
+                    header.Add("DocumentType^1^" & rdr.Name & "^2^" & rdr.Value & "^3^" & IIf(rdr.GetAttribute("PUBLIC") Is Nothing, _
+                        IIf(rdr.GetAttribute("SYSTEM") Is Nothing, "", "SYSTEM """ & rdr.GetAttribute("SYSTEM") & """"), _
+                        "PUBLIC """ & rdr.GetAttribute("PUBLIC") & """ """ & rdr.GetAttribute("SYSTEM") & """"))
+            End Select
+        Loop
+        rdr.Close()
+        xds.AcceptChanges()
+        DBTreeView1.TopStrings = header.ToArray()
+        XmlTreeView = DBTreeView1.TreeView
+        DBTreeView1.DataSet = xds
+        DBTreeView1.Modified = False
+        ChangesMade = False
+        XmlFileName = fileName
+        CurTableName = ""
+        ShowXmlInGrid()
+        DBTreeView1.BringToFront()
+        Me.Text = "Dranelix - " & IO.Path.GetFileName(fileName)
+    End Sub
+
+    ''' <summary>Writes the (edited) header, then the tree's current DataSet.</summary>
+    Public Sub SaveXml(ByVal fileName As String)
+        Dim sw As New IO.StreamWriter(fileName)
+        For i As Integer = 0 To DBTreeView1.TopStringsEdit.GetUpperBound(0)
+            sw.WriteLine(DBTreeView1.TopStringsEdit(i, 0))
+        Next
+        sw.Write(DBTreeView1.DataSet.GetXml())
+        sw.Close()
+        DBTreeView1.DataSet.AcceptChanges()
+        DBTreeView1.Modified = False
+        ChangesMade = False
+        XmlFileName = fileName
+        Me.Text = "Dranelix - " & IO.Path.GetFileName(fileName)
+    End Sub
+
+    ''' <summary>
+    ''' Asks whether to save unsaved changes (also those made in the grid). False when the user
+    ''' cancels, or cancels the save.
+    ''' </summary>
+    Private Function AskSaveXml() As Boolean
+        If DBTreeView1.DataSet Is Nothing OrElse Not (DBTreeView1.Modified OrElse DBTreeView1.DataSet.HasChanges()) Then Return True
+        Select Case MessageBox.Show("Save the changes to the XML document?", "Dranelix", MessageBoxButtons.YesNoCancel, MessageBoxIcon.Question)
+            Case DialogResult.Yes
+                MenuFileSaveXml.PerformClick()
+                Return Not DBTreeView1.Modified
+            Case DialogResult.No
+                Return True
+        End Select
+        Return False
+    End Function
+
+    Private Sub MenuFileOpenXml_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuFileOpenXml.Click
+        Dim dlg As New OpenFileDialog
+        dlg.Filter = "XML documents (*.xml)|*.xml|All files (*.*)|*.*"
+        If AskSaveXml() AndAlso dlg.ShowDialog() = DialogResult.OK Then
+            Try
+                OpenXml(dlg.FileName)
+            Catch ex As Exception
+                MessageBox.Show(ex.Message, "Open XML", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            End Try
+        End If
+    End Sub
+
+    Private Sub MenuFileSaveXml_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuFileSaveXml.Click
+        If XmlFileName = "" Then
+            MenuFileSaveXmlAs.PerformClick()
+        ElseIf Not DBTreeView1.DataSet Is Nothing Then
+            SaveXml(XmlFileName)
+        End If
+    End Sub
+
+    Private Sub MenuFileSaveXmlAs_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuFileSaveXmlAs.Click
+        Dim dlg As New SaveFileDialog
+        dlg.Filter = "XML documents (*.xml)|*.xml|All files (*.*)|*.*"
+        dlg.FileName = XmlFileName
+        If Not DBTreeView1.DataSet Is Nothing AndAlso dlg.ShowDialog() = DialogResult.OK Then SaveXml(dlg.FileName)
+    End Sub
+
+    Private Sub XmlDocuments_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
+        e.Cancel = Not AskSaveXml()
+    End Sub
+
+    ''' <summary>The grid shows the document's first top-level table (its nested rows through the relations).</summary>
+    Private Sub ShowXmlInGrid()
+        DataGrid1.DataSource = Nothing
+        For Each dt As DataTable In DBTreeView1.DataSet.Tables
+            If dt.ParentRelations.Count = 0 Then
+                DataGrid1.CaptionText = dt.TableName
+                DataGrid1.DataSource = dt
+                Exit For
+            End If
+        Next
+    End Sub
+
+    ''' <summary>After a paste or an insert the tree holds a new DataSet: the grid follows it.</summary>
+    Private Sub XmlTreeView_AfterSelect(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeViewEventArgs) Handles XmlTreeView.AfterSelect
+        Dim dt As DataTable = TryCast(DataGrid1.DataSource, DataTable)
+        If dt Is Nothing OrElse Not dt.DataSet Is DBTreeView1.DataSet Then ShowXmlInGrid()
+    End Sub
+
 #End Region
 
 #Region " Database connection "
+
+    Private Sub MenuFileConnect_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuFileConnect.Click
+        Dim frm As New frmOpenDB
+        frm.ShowDialog()
+        If frm.ReturnCode Then
+            DataGrid1.DataSource = Nothing
+            CurTableName = ""
+            lstTables.Items.Clear()
+            If strConnKind = "ODBC" Then
+                If frm.RichTextBox1.Text.Trim <> "" Then
+                    LoadTable("", frm.RichTextBox1.Text.Trim)
+                ElseIf frm.txbxConnStr.Text.Trim <> "" Then
+                    LoadTable(frm.txbxConnStr.Text.Trim)
+                End If
+            Else
+                LoadTablesList()
+            End If
+        End If
+        frm.Dispose()
+    End Sub
+
+    ''' <summary>
+    ''' The user's tables, listed beside the grid.
+    ''' </summary>
+    Private Sub LoadTablesList()
+        lstTables.Items.Clear()
+        Dim sql As String = "SELECT table_name FROM user_tables ORDER BY table_name"
+        If strConnKind = "SQLServer" Then sql = "SELECT table_name FROM information_schema.tables WHERE table_type = 'BASE TABLE' ORDER BY table_name"
+        Dim dt As DataTable = GetData(sql)
+        If Not dt Is Nothing Then
+            For Each dr As DataRow In dt.Rows
+                lstTables.Items.Add(dr(0))
+            Next
+        End If
+        lstTables.BringToFront()
+    End Sub
+
+    Private Sub lstTables_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles lstTables.SelectedIndexChanged
+        If lstTables.SelectedIndex >= 0 Then LoadTable(lstTables.SelectedItem)
+    End Sub
+
+    ''' <summary>
+    ''' Shows the rows of a table of the open connection in the grid, or those of query when it is
+    ''' given (name is then empty); CurTableName becomes name.
+    ''' </summary>
+    Public Sub LoadTable(ByVal name As String, Optional ByVal query As String = "")
+        Dim dt As DataTable = GetData(IIf(query = "", "SELECT * FROM " & name, query))
+        If dt Is Nothing Then Exit Sub
+        dt.TableName = IIf(name = "", "Query", name)
+        CurTableName = name
+        DataGrid1.CaptionText = dt.TableName
+        DataGrid1.DataSource = dt
+    End Sub
+
+    ''' <summary>
+    ''' The rows that sql gives through the open connection, or Nothing after telling why not.
+    ''' </summary>
+    Private Function GetData(ByVal sql As String) As DataTable
+        Dim dt As New DataTable
+        Dim da As System.Data.Common.DbDataAdapter
+        Try
+            If strConnKind = "ODBC" Then
+                da = New System.Data.Odbc.OdbcDataAdapter(sql, strConnect)
+            Else
+                da = New System.Data.OleDb.OleDbDataAdapter(sql, strConnect)
+            End If
+            da.Fill(dt)
+            Return dt
+        Catch ex As Exception
+            MessageBox.Show(ex.Message, "Dranelix", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Return Nothing
+        End Try
+    End Function
+
 #End Region
 
 #Region " Grid columns "
@@ -104,15 +303,61 @@ Public Class frmMain
 #End Region
 
 #Region " Convert "
+
+    Private Sub MenuFileConvert_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuFileConvert.Click
+        Dim tbl As DataTable = TryCast(DataGrid1.DataSource, DataTable)
+        If tbl Is Nothing Then Exit Sub
+        If tbl.DataSet Is Nothing Then
+            Dim ds As New DataSet
+            If tbl.TableName <> "" Then ds.DataSetName = tbl.TableName
+            ds.Tables.Add(tbl)
+        End If
+        Dim frm As New frmConvert
+        frm.DBDataSet = tbl.DataSet
+        frm.DBView = tbl.DefaultView
+        frm.objFrm = Me
+        frm.ShowDialog()
+    End Sub
+
 #End Region
 
 #Region " Table design "
+
+    Private Sub MenuData_Popup(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuData.Popup
+        ' Table design speaks Oracle's SQL.
+        MenuDataTableDesign.Enabled = strConnKind = "Oracle" AndAlso lstTables.SelectedIndex >= 0
+        MenuDataCreateTable.Enabled = strConnKind = "Oracle"
+    End Sub
+
+    Private Sub MenuDataTableDesign_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuDataTableDesign.Click
+        OpenTableDesign(lstTables.SelectedItem.ToString, False)
+    End Sub
+
+    Private Sub MenuDataCreateTable_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuDataCreateTable.Click
+        Dim name As String = Trim(InputBox("Name of the new table:", "Create Table"))
+        If name <> "" Then OpenTableDesign(UCase(RightFieldNameOracle(name)), True)
+    End Sub
+
+    Private Sub OpenTableDesign(ByVal name As String, ByVal create As Boolean)
+        Dim frm As New frmTableDesign
+        frm.TableName = name
+        frm.strConnect = strConnect
+        frm.bCreateTable = create
+        frm.ShowDialog()
+        If frm.Updated Then
+            Dim shown As String = CurTableName
+            LoadTablesList()
+            If shown <> "" Then LoadTable(shown)
+        End If
+        frm.Dispose()
+    End Sub
+
 #End Region
 
 #Region " Relations "
 
     ''' <summary>The relations diagram reads the Oracle dictionary, so it needs an Oracle connection.</summary>
-    Private Sub MenuData_Popup(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuData.Popup
+    Private Sub MenuDataRelations_Popup(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuData.Popup
         MenuDataRelations.Enabled = (GlobModl.strConnKind = "Oracle")
     End Sub
 
@@ -124,6 +369,97 @@ Public Class frmMain
 #End Region
 
 #Region " Print "
+
+    Private PrintTable As DataTable
+    Private PrintGrid As Grid
+    Private PrintRow As Integer
+
+    ''' <summary>
+    ''' A document printing what DataGrid1 shows, or Nothing when it shows no table or no rows.
+    ''' </summary>
+    Private Function NewGridDocument() As Printing.PrintDocument
+        Dim src As Object = DataGrid1.DataSource
+        If TypeOf src Is DataSet Then src = CType(src, DataSet).Tables(DataGrid1.DataMember)
+        If TypeOf src Is DataView Then src = CType(src, DataView).Table
+        PrintTable = TryCast(src, DataTable)
+        If PrintTable Is Nothing OrElse PrintTable.Rows.Count = 0 Then Return Nothing
+        Dim doc As New Printing.PrintDocument
+        doc.DocumentName = DataGrid1.CaptionText
+        AddHandler doc.BeginPrint, AddressOf GridDocument_BeginPrint
+        AddHandler doc.PrintPage, AddressOf GridDocument_PrintPage
+        Return doc
+    End Function
+
+    Private Sub MenuFilePrintPreview_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuFilePrintPreview.Click
+        Dim doc As Printing.PrintDocument = NewGridDocument()
+        If doc Is Nothing Then Exit Sub
+        Dim dlg As New PrintPreviewDialog
+        dlg.Document = doc
+        dlg.ShowDialog(Me)
+    End Sub
+
+    Private Sub MenuFilePrint_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuFilePrint.Click
+        Dim doc As Printing.PrintDocument = NewGridDocument()
+        If doc Is Nothing Then Exit Sub
+        Dim dlg As New PrintDialog
+        dlg.Document = doc
+        If dlg.ShowDialog(Me) = DialogResult.OK Then doc.Print()
+    End Sub
+
+    ''' <summary>
+    ''' The picture of the grid is taken as printing begins, in black and white for a printer without colour.
+    ''' </summary>
+    Private Sub GridDocument_BeginPrint(ByVal sender As Object, ByVal e As Printing.PrintEventArgs)
+        PrintGrid = New Grid(DataGrid1, PrintTable, Not CType(sender, Printing.PrintDocument).DefaultPageSettings.Color)
+        PrintRow = 0
+    End Sub
+
+    ''' <summary>
+    ''' Each page has the caption, the headers and as many rows as fit; columns keep the grid's widths.
+    ''' </summary>
+    Private Sub GridDocument_PrintPage(ByVal sender As Object, ByVal e As Printing.PrintPageEventArgs)
+        Dim gr As Grid = PrintGrid, j As Integer
+        Dim x0 As Single = e.MarginBounds.Left, y As Single = e.MarginBounds.Top
+        Dim left0 As Single = gr(0, 0).X
+        Dim lastCell As Cell = gr(0, gr.Columns - 1)
+        Using pen As New Pen(gr.LineColor)
+            If gr.CaptionText <> "" Then
+                Dim h As Single = gr.CaptionFont.GetHeight(e.Graphics) + 6
+                PrintBox(e.Graphics, gr.CaptionText, gr.CaptionFont, HorizontalAlignment.Left, _
+                    New RectangleF(x0, y, lastCell.X + lastCell.Width - left0, h), gr.CaptionBackColor, gr.CaptionForeColor, pen)
+                y += h
+            End If
+            For j = 0 To gr.Columns - 1
+                PrintBox(e.Graphics, gr(j).Text, gr(j).Font, gr(j).Alignment, New RectangleF(x0 + gr(0, j).X - left0, y, _
+                    gr(0, j).Width, gr(j).Height), gr.HeaderBackColor, gr.HeaderForeColor, pen)
+            Next
+            y += gr(0).Height
+            Do While PrintRow < gr.Rows AndAlso y + gr(PrintRow, 0).Height <= e.MarginBounds.Bottom
+                For j = 0 To gr.Columns - 1
+                    Dim c As Cell = gr(PrintRow, j)
+                    PrintBox(e.Graphics, c.Text, c.Font, c.Alignment, New RectangleF(x0 + c.X - left0, y, c.Width, c.Height), _
+                        IIf(PrintRow Mod 2 = 1, gr.AlternatingBackColor, gr.BackColor), gr.ForeColor, pen)
+                Next
+                y += gr(PrintRow, 0).Height
+                PrintRow += 1
+            Loop
+        End Using
+        e.HasMorePages = PrintRow < gr.Rows
+    End Sub
+
+    Private Sub PrintBox(ByVal g As Graphics, ByVal text As String, ByVal font As Font, ByVal align As HorizontalAlignment, _
+        ByVal r As RectangleF, ByVal back As Color, ByVal fore As Color, ByVal pen As Pen)
+        Dim sf As New StringFormat(StringFormatFlags.NoWrap)
+        sf.Alignment = New StringAlignment() {StringAlignment.Near, StringAlignment.Far, StringAlignment.Center}(align)
+        sf.LineAlignment = StringAlignment.Center
+        sf.Trimming = StringTrimming.EllipsisCharacter
+        Using b As New SolidBrush(back), f As New SolidBrush(fore)
+            g.FillRectangle(b, r)
+            g.DrawString(text, font, f, r, sf)
+        End Using
+        g.DrawRectangle(pen, r.X, r.Y, r.Width, r.Height)
+    End Sub
+
 #End Region
 
 #Region " Registration "
