@@ -1,6 +1,3 @@
-' Mono's Windows Forms and its font lookup are not safe across threads: test classes run one at a time.
-<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
-
 Public Class OptionsTests
     Implements IDisposable
 
