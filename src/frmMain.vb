@@ -421,7 +421,10 @@ Public Class frmMain
     ''' </summary>
     Public Sub ApplyOptions()
         If CurrentDGFontName <> "" Then DataGrid1.Font = New Font(CurrentDGFontName, CSng(Val(CurrentDGFontSize)), CType([Enum].Parse(GetType(FontStyle), CurrentDGFontStyle), FontStyle))
-        If TypeOf DataGrid1.DataSource Is DataTable Then SetGridColumns(DataGrid1.DataSource)
+        Dim dt As DataTable = TryCast(DataGrid1.DataSource, DataTable)
+        If Not dt Is Nothing Then SetGridColumns(dt)
+        ' Database rows are edited only where allowed; an XML document's tables (in its DataSet) stay editable.
+        Dim locked As Boolean = Not AAllowEdit And (dt Is Nothing OrElse dt.DataSet Is Nothing)
         Dim targets As New ArrayList(DataGrid1.TableStyles)
         targets.Add(DataGrid1)
         For Each o As Object In targets
@@ -430,7 +433,7 @@ Public Class frmMain
             o.AlternatingBackColor = Color.FromArgb(IIf(AAlternate, ADGAltBackColor, ADGBackColor))
             o.HeaderBackColor = Color.FromArgb(ADGTtlBackColor)
             o.HeaderForeColor = Color.FromArgb(ADGTtlForeColor)
-            o.ReadOnly = Not AAllowEdit
+            o.ReadOnly = locked
         Next
     End Sub
 
