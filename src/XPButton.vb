@@ -14,6 +14,12 @@ Public Class XPButton
     Private _ImageAlign As ImageAligns = ImageAligns.Left
     Private tip As New ToolTip
 
+    Protected Overrides Sub OnPaint(ByVal e As PaintEventArgs)
+        MyBase.OnPaint(e)
+        ' A caption taller than the button's inside is left out by the base drawing: it is drawn here.
+        If TextRenderer.MeasureText(Text, Font).Height > Height - 6 Then TextRenderer.DrawText(e.Graphics, Text, Font, ClientRectangle, ForeColor, TextFormatFlags.HorizontalCenter Or TextFormatFlags.VerticalCenter)
+    End Sub
+
     Public Property ButtonTipText() As String
         Get
             Return _ButtonTipText

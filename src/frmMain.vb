@@ -263,7 +263,8 @@ Public Class frmMain
     ''' given (name is then empty); CurTableName becomes name.
     ''' </summary>
     Public Sub LoadTable(ByVal name As String, Optional ByVal query As String = "")
-        Dim dt As DataTable = GetData(IIf(query = "", "SELECT * FROM " & name, query))
+        ' Oracle rows carry their ROWID (Options: ROWID column).
+        Dim dt As DataTable = GetData(IIf(query <> "", query, IIf(strConnKind = "Oracle", "SELECT ROWID, t.* FROM " & name & " t", "SELECT * FROM " & name)))
         If dt Is Nothing Then Exit Sub
         dt.TableName = IIf(name = "", "Query", name)
         CurTableName = name
@@ -548,6 +549,8 @@ Public Class frmMain
     ''' </summary>
     Private Sub GridDocument_BeginPrint(ByVal sender As Object, ByVal e As Printing.PrintEventArgs)
         PrintGrid = New Grid(DataGrid1, PrintTable, Not CType(sender, Printing.PrintDocument).DefaultPageSettings.Color)
+        ' The picture replaces the grid's table style with a plain one: the grid gets its own back.
+        ApplyOptions()
         PrintRow = 0
     End Sub
 
