@@ -492,9 +492,10 @@ Public Class frmMain
 #Region " Table design "
 
     Private Sub MenuData_Popup(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuData.Popup
-        ' Table design speaks Oracle's SQL.
+        ' Table design and the relations diagram speak Oracle's SQL.
         MenuDataTableDesign.Enabled = strConnKind = "Oracle" AndAlso lstTables.SelectedIndex >= 0
         MenuDataCreateTable.Enabled = strConnKind = "Oracle"
+        MenuDataRelations.Enabled = strConnKind = "Oracle"
     End Sub
 
     Private Sub MenuDataTableDesign_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuDataTableDesign.Click
@@ -524,10 +525,6 @@ Public Class frmMain
 
 #Region " Relations "
 
-    ''' <summary>The relations diagram reads the Oracle dictionary, so it needs an Oracle connection.</summary>
-    Private Sub MenuDataRelations_Popup(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuData.Popup
-        MenuDataRelations.Enabled = (GlobModl.strConnKind = "Oracle")
-    End Sub
 
     Private Sub MenuDataRelations_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuDataRelations.Click
         Dim frm As New frmRelations

@@ -2,7 +2,7 @@ Imports System.Reflection
 
 Public Class TableDesignTests
     <Fact>
-    Public Sub TableDesignOnlyOnOracle()
+    Public Sub TableDesignAndRelationsOnlyOnOracle()
         Dim frm As New frmMain
         Dim popup As MethodInfo = GetType(MenuItem).GetMethod("OnPopup", BindingFlags.NonPublic Or BindingFlags.Instance)
         Try
@@ -10,9 +10,11 @@ Public Class TableDesignTests
             popup.Invoke(frm.MenuData, {EventArgs.Empty})
             Assert.False(frm.MenuDataCreateTable.Enabled)
             Assert.False(frm.MenuDataTableDesign.Enabled)
+            Assert.False(frm.MenuDataRelations.Enabled)
             GlobModl.strConnKind = "Oracle"
             popup.Invoke(frm.MenuData, {EventArgs.Empty})
             Assert.True(frm.MenuDataCreateTable.Enabled)
+            Assert.True(frm.MenuDataRelations.Enabled)
             Assert.False(frm.MenuDataTableDesign.Enabled)
         Finally
             GlobModl.strConnKind = Nothing
