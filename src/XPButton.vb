@@ -17,7 +17,7 @@ Public Class XPButton
     Protected Overrides Sub OnPaint(ByVal e As PaintEventArgs)
         MyBase.OnPaint(e)
         ' A caption taller than the button's inside is left out by the base drawing: it is drawn here.
-        If TextRenderer.MeasureText(Text, Font).Height > Height - 6 Then TextRenderer.DrawText(e.Graphics, Text, Font, ClientRectangle, ForeColor, TextFormatFlags.HorizontalCenter Or TextFormatFlags.VerticalCenter)
+        If TextRenderer.MeasureText(Text, Font).Height > Height - 8 Then TextRenderer.DrawText(e.Graphics, Text, Font, ClientRectangle, ForeColor, TextFormatFlags.HorizontalCenter Or TextFormatFlags.VerticalCenter)
     End Sub
 
     Public Property ButtonTipText() As String
