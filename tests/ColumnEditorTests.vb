@@ -75,16 +75,13 @@ Public Class ColumnEditorTests
 
         ' The lookup (HotKey) starts at the shown row; Enter chooses the row moved to.
         Dim start As Integer = -1
-        Dim timer As New Timer With {.Interval = 200}
-        AddHandler timer.Tick, Sub()
-                                   timer.Stop()
-                                   Dim dlg As frmDG = Application.OpenForms.OfType(Of frmDG).Single
-                                   start = dlg.BindingContext(dlg.Tbl).Position
-                                   dlg.BindingContext(dlg.Tbl).Position = 0
-                                   Dim m As Message = Message.Create(dlg.DataGrid1.Handle, &H100, New IntPtr(Keys.Enter), IntPtr.Zero)
-                                   dlg.DataGrid1.PreProcessMessage(m)
-                               End Sub
-        timer.Start()
+        DatabaseTests.WhenOpen(Function(f) TypeOf f Is frmDG, Sub(f)
+                                                                 Dim dlg As frmDG = DirectCast(f, frmDG)
+                                                                 start = dlg.BindingContext(dlg.Tbl).Position
+                                                                 dlg.BindingContext(dlg.Tbl).Position = 0
+                                                                 Dim m As Message = Message.Create(dlg.DataGrid1.Handle, &H100, New IntPtr(Keys.Enter), IntPtr.Zero)
+                                                                 dlg.DataGrid1.PreProcessMessage(m)
+                                                             End Sub)
         WndProc.Invoke(combo, New Object() {Message.Create(combo.Handle, &H100, New IntPtr(Keys.F2), IntPtr.Zero)})
         Assert.Equal(1, start)
         Assert.Equal("apple", combo.Text)

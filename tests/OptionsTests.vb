@@ -19,14 +19,7 @@ Public Class OptionsTests
 
     ''' <summary>Runs act on the modal dialog of type T once it shows.</summary>
     Private Shared Sub OnDialog(Of T As Form)(ByVal act As Action(Of T))
-        Dim tm As New Timer With {.Interval = 100}
-        AddHandler tm.Tick, Sub()
-                                Dim f As T = Application.OpenForms.OfType(Of T)().FirstOrDefault()
-                                If f Is Nothing OrElse Not f.Visible Then Exit Sub
-                                tm.Stop()
-                                act(f)
-                            End Sub
-        tm.Start()
+        DatabaseTests.WhenOpen(Function(f) TypeOf f Is T, Sub(f) act(DirectCast(f, T)))
     End Sub
 
     Private Shared Function ShownTable() As DataTable
