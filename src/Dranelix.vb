@@ -54,6 +54,7 @@ Public Class Grid
         sHeaderFont = dg.HeaderFont
         rowCount = dt.Rows.Count
         cols = dt.Columns.Count
+        DgTbleStylePropSgn(dg)
         SetStyles_fromDg(dg, dt)
         ReDim Cells(rowCount - 1, cols - 1)
         ReDim Headers(cols)
@@ -65,7 +66,6 @@ Public Class Grid
             Next
         Next
         setheaders(dg, dt)
-        DgTbleStylePropSgn(dg)
     End Sub
     ''' <summary>
     ''' Out-of-range indexes return Nothing on read and are ignored on write. Cells must be

@@ -10,6 +10,8 @@ Public Class PrintTests
         dt.Columns.Add("Qty", GetType(Integer))
         dt.Rows.Add(New Object() {"apple", 1})
         dt.Rows.Add(New Object() {"pear", 2})
+        Dim ts As New DataGridTableStyle With {.MappingName = "Fruit", .HeaderBackColor = Color.Lavender, .BackColor = Color.Beige, .AlternatingBackColor = Color.Silver}
+        dg.TableStyles.Add(ts)
         dg.DataSource = dt
         dg.CaptionText = "Fruit"
         dg.CaptionBackColor = Color.Navy
@@ -27,15 +29,19 @@ Public Class PrintTests
         Assert.True(g(0, 1).X > g(0, 0).X)
         Assert.Equal("Fruit", g.CaptionText)
         Assert.Equal(Color.Navy, g.CaptionBackColor)
-        Assert.Equal(dg.TableStyles(0).HeaderBackColor, g.HeaderBackColor)
-        Assert.Equal(dg.TableStyles(0).BackColor, g.BackColor)
+        Assert.Equal(Color.Lavender, g.HeaderBackColor)
+        Assert.Equal(Color.Beige, g.BackColor)
+        Assert.Equal(Color.Silver, g.AlternatingBackColor)
 
+        dg.TableStyles.Clear()
+        dg.TableStyles.Add(ts)
         g = New Grid(dg, dt, True)
         Assert.Equal("pear", g(1, 0).Text)
         Assert.Equal(Color.GhostWhite, g.CaptionBackColor)
         Assert.Equal(Color.FloralWhite, g.HeaderBackColor)
         Assert.Equal(Color.White, g.BackColor)
         Assert.Equal(Color.Black, g.ForeColor)
+        Assert.Equal(Color.LightGray, g.AlternatingBackColor)
         frm.Close()
     End Sub
 End Class
