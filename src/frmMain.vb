@@ -267,6 +267,8 @@ Public Class frmMain
         Dim dt As DataTable = GetData(IIf(query <> "", query, IIf(strConnKind = "Oracle", "SELECT ROWID, t.* FROM " & name & " t", "SELECT * FROM " & name)))
         If dt Is Nothing Then Exit Sub
         dt.TableName = IIf(name = "", "Query", name)
+        ' In its DataSet (named for Convert's file name) before the grid takes the table's DefaultView.
+        Call New DataSet(dt.TableName).Tables.Add(dt)
         CurTableName = name
         DataGrid1.CaptionText = dt.TableName
         DataGrid1.DataSource = dt
@@ -454,8 +456,8 @@ Public Class frmMain
         If CurrentDGFontName <> "" Then DataGrid1.Font = New Font(CurrentDGFontName, CSng(Val(CurrentDGFontSize)), CType([Enum].Parse(GetType(FontStyle), CurrentDGFontStyle), FontStyle))
         Dim dt As DataTable = TryCast(DataGrid1.DataSource, DataTable)
         If Not dt Is Nothing Then SetGridColumns(dt)
-        ' Database rows are edited only where allowed; an XML document's tables (in its DataSet) stay editable.
-        Dim locked As Boolean = Not AAllowEdit And (dt Is Nothing OrElse dt.DataSet Is Nothing)
+        ' Database rows are edited only where allowed; an XML document's tables (in the tree's DataSet) stay editable.
+        Dim locked As Boolean = Not AAllowEdit And (dt Is Nothing OrElse dt.DataSet Is Nothing OrElse Not dt.DataSet Is DBTreeView1.DataSet)
         Dim targets As New ArrayList(DataGrid1.TableStyles)
         targets.Add(DataGrid1)
         For Each o As Object In targets
@@ -475,11 +477,6 @@ Public Class frmMain
     Private Sub MenuFileConvert_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuFileConvert.Click
         Dim tbl As DataTable = TryCast(DataGrid1.DataSource, DataTable)
         If tbl Is Nothing Then Exit Sub
-        If tbl.DataSet Is Nothing Then
-            Dim ds As New DataSet
-            If tbl.TableName <> "" Then ds.DataSetName = tbl.TableName
-            ds.Tables.Add(tbl)
-        End If
         Dim frm As New frmConvert
         frm.DBDataSet = tbl.DataSet
         frm.DBView = tbl.DefaultView

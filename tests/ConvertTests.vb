@@ -14,17 +14,24 @@ Public Class ConvertTests
         tbl.Columns.Add("Qty", GetType(Integer))
         tbl.Rows.Add("AAA1", "Pen, blue", 1.5, 3)
         tbl.Rows.Add("AAA2", "<Ink>", 20, 10)
+        Call New DataSet(tbl.TableName).Tables.Add(tbl) ' as frmMain.LoadTable does
         Return tbl
     End Function
 
-    ''' <summary>
-    ''' File > Convert… on a main window showing tbl: picks list item, accepts file as the save
-    ''' dialog does (FileOk), closes message boxes. Returns the message boxes' texts.
-    ''' </summary>
     Private Function Export(ByVal tbl As DataTable, ByVal item As Integer, ByVal file As String) As String
-        Directory.CreateDirectory(dir)
-        Dim main As New frmMain, shown As String = "", ticks As Integer
+        Dim main As New frmMain
         main.DataGrid1.DataSource = tbl
+        Export = Export(main, item, file)
+        main.Dispose()
+    End Function
+
+    ''' <summary>
+    ''' File > Convert… on main: picks list item, accepts file as the save dialog does (FileOk),
+    ''' closes message boxes. Returns the message boxes' texts.
+    ''' </summary>
+    Private Function Export(ByVal main As frmMain, ByVal item As Integer, ByVal file As String) As String
+        Directory.CreateDirectory(dir)
+        Dim shown As String = "", ticks As Integer
         Dim t As New Timer With {.Interval = 100}
         AddHandler t.Tick,
             Sub()
@@ -48,7 +55,6 @@ Public Class ConvertTests
         t.Start()
         main.MenuFileConvert.PerformClick()
         t.Stop()
-        main.Dispose()
         Return shown
     End Function
 
@@ -65,6 +71,24 @@ Public Class ConvertTests
         Assert.Contains("<TR>" & vbCrLf & "<TD><B>Name</B></TD><TD><B>Price</B></TD><TD><B>Qty</B></TD></TR>" & vbCrLf, h)
         Assert.Contains("<TR>" & vbCrLf & "<TD>Pen, blue</TD><TD>1.5</TD><TD>3</TD></TR>" & vbCrLf & "<TR>" & vbCrLf & "<TD>|Ink|</TD><TD>20</TD><TD>10</TD></TR>" & vbCrLf & "</TABLE>", h)
         Assert.DoesNotContain("ROWID", h)
+        Directory.Delete(dir, True)
+    End Sub
+
+    <Fact>
+    Public Sub FilteredOdbcTableExportsShownRowsAndCancelShowsAllAgain()
+        Dim db As New DatabaseTests ' whose constructor names its data source to ODBC
+        Dim main As New frmMain, csv As String = Path.Combine(dir, "emp.csv")
+        DatabaseTests.ConnectFromMenu(main, "emp", "")
+        FilterTests.Filter(main, Sub(f)
+                                     f.DataGrid1.CurrentCell = New DataGridCell(0, 1)
+                                     f.DataGrid1.Controls.OfType(Of DataGridComboBox).Single(Function(x) x.Visible).Text = "Bob"
+                                 End Sub)
+        Export(main, 1, csv)
+        Assert.Equal("id,name" & vbCrLf & "2,Bob" & vbCrLf, File.ReadAllText(csv))
+        DatabaseTests.WhenOpen(Function(f) TypeOf f Is frmFilter, Sub(f) DirectCast(f, frmFilter).btnClose.PerformClick())
+        main.MenuDataFilter.PerformClick()
+        Assert.Equal(3, main.BindingContext(main.DataGrid1.DataSource).Count)
+        main.Dispose()
         Directory.Delete(dir, True)
     End Sub
 

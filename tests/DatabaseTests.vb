@@ -44,7 +44,7 @@ Public Class DatabaseTests
         Return f.GetType().Name = "MessageBoxForm"
     End Function
 
-    Private Shared Sub ConnectFromMenu(ByVal main As frmMain, ByVal table As String, ByVal query As String)
+    Friend Shared Sub ConnectFromMenu(ByVal main As frmMain, ByVal table As String, ByVal query As String)
         WhenOpen(Function(f) TypeOf f Is frmOpenDB, Sub(f)
                                                         Dim dlg As frmOpenDB = DirectCast(f, frmOpenDB)
                                                         dlg.rbODBC.Checked = True

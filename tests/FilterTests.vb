@@ -16,7 +16,7 @@ Public Class FilterTests
     End Function
 
     ''' <summary>Data > Filter… with setUp done in the dialog before Set Filter; gives the dialog.</summary>
-    Private Shared Function Filter(ByVal main As frmMain, ByVal setUp As Action(Of frmFilter)) As frmFilter
+    Friend Shared Function Filter(ByVal main As frmMain, ByVal setUp As Action(Of frmFilter)) As frmFilter
         Dim dlg As frmFilter = Nothing
         DatabaseTests.WhenOpen(Function(f) TypeOf f Is frmFilter, Sub(f)
                                                                       dlg = DirectCast(f, frmFilter)

@@ -28,6 +28,7 @@ Public Class OptionsTests
         dt.Columns.Add("price", GetType(Double))
         dt.Columns.Add("sold", GetType(Date))
         dt.Rows.Add("tea", 2.5, #3/4/2024#)
+        Call New DataSet(dt.TableName).Tables.Add(dt) ' as frmMain.LoadTable does
         Return dt
     End Function
 
