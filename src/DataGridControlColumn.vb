@@ -125,6 +125,6 @@ Public MustInherit Class DataGridControlColumn
 
     Protected Overloads Overrides Sub Paint(ByVal g As Graphics, ByVal bounds As Rectangle, ByVal source As CurrencyManager, ByVal rowNum As Integer, ByVal backBrush As Brush, ByVal foreBrush As Brush, ByVal alignToRight As Boolean)
         g.FillRectangle(backBrush, bounds)
-        g.DrawString(CellText(source, rowNum), DataGridTableStyle.DataGrid.Font, foreBrush, RectangleF.op_Implicit(bounds))
+        g.DrawString(CellText(source, rowNum), DataGridTableStyle.DataGrid.Font, foreBrush, RectangleF.op_Implicit(bounds), New StringFormat(StringFormatFlags.NoWrap))
     End Sub
 End Class

@@ -345,6 +345,8 @@ Public Class frmMain
             If TypeOf cs Is DataGridDateTimeColumn Then cs.Width = Math.Max(DataGrid1.PreferredColumnWidth, TextRenderer.MeasureText("00/00/0000 ", DataGrid1.Font).Width)
             ts.GridColumnStyles.Add(cs)
         Next
+        ' The edit in progress ends as the grid ends one, so that no editor of the old style stays on screen.
+        If DataGrid1.TableStyles.Count > 0 And DataGrid1.CurrentRowIndex >= 0 Then DataGrid1.EndEdit(DataGrid1.TableStyles(0).GridColumnStyles(DataGrid1.CurrentCell.ColumnNumber), DataGrid1.CurrentRowIndex, False)
         DataGrid1.TableStyles.Clear()
         DataGrid1.TableStyles.Add(ts)
     End Sub

@@ -76,6 +76,22 @@ Public Class OptionsTests
     End Sub
 
     <Fact>
+    Public Sub ApplyingOptionsLeavesNoCellEditorOnScreen()
+        SaveSetting("Dranelix", "Options", "AllowEdit", "True")
+        ReadOptions()
+        Dim main As New frmMain
+        OnDialog(Of frmFront)(Sub(f) f.Close())
+        main.Show()
+        main.DataGrid1.DataSource = ShownTable()
+        main.DataGrid1.CurrentCell = New DataGridCell(0, 1)
+        main.DataGrid1.CurrentCell = New DataGridCell(0, 0)
+        Dim editor As TextEdit = main.DataGrid1.Controls.OfType(Of TextEdit).Single(Function(c) c.Visible)
+        main.ApplyOptions()
+        Assert.False(editor.Visible)
+        main.Close()
+    End Sub
+
+    <Fact>
     Public Sub DateFormatOptionSetsTheDateColumnStencil()
         Dim main As New frmMain
         main.DataGrid1.DataSource = ShownTable()
