@@ -9,6 +9,7 @@ Public MustInherit Class DataGridControlColumn
     Protected Entry As Control
     Private Changed As Boolean
     Private Loading As Boolean
+    Private Shared ReadOnly OneLine As New StringFormat(StringFormatFlags.NoWrap)
 
     ''' <summary>The control that holds the cell as text (the box of a NumericBox or DateTimeBox).</summary>
     Public ReadOnly Property Editor() As Control
@@ -125,6 +126,6 @@ Public MustInherit Class DataGridControlColumn
 
     Protected Overloads Overrides Sub Paint(ByVal g As Graphics, ByVal bounds As Rectangle, ByVal source As CurrencyManager, ByVal rowNum As Integer, ByVal backBrush As Brush, ByVal foreBrush As Brush, ByVal alignToRight As Boolean)
         g.FillRectangle(backBrush, bounds)
-        g.DrawString(CellText(source, rowNum), DataGridTableStyle.DataGrid.Font, foreBrush, RectangleF.op_Implicit(bounds), New StringFormat(StringFormatFlags.NoWrap))
+        g.DrawString(CellText(source, rowNum), DataGridTableStyle.DataGrid.Font, foreBrush, RectangleF.op_Implicit(bounds), OneLine)
     End Sub
 End Class

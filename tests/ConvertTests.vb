@@ -76,7 +76,7 @@ Public Class ConvertTests
 
     <Fact>
     Public Sub FilteredOdbcTableExportsShownRowsAndCancelShowsAllAgain()
-        Dim db As New DatabaseTests ' whose constructor names its data source to ODBC
+        Dim db As New DatabaseTests ' its constructor points ODBCINI at the test data source
         Dim main As New frmMain, csv As String = Path.Combine(dir, "emp.csv")
         DatabaseTests.ConnectFromMenu(main, "emp", "")
         FilterTests.Filter(main, Sub(f)
