@@ -57,7 +57,12 @@ Public Class DataGridComboBoxColumn
         Return MyBase.FormatValue(value)
     End Function
 
+    ''' <summary>
+    ''' Shows the value and selects its row of the list (none when no row holds it), so that a
+    ''' choice of any row, the first included, is a change.
+    ''' </summary>
     Protected Overrides Sub ShowValue(ByVal value As Object)
+        Combo.SelectedIndex = CType(Combo.DataSource, DataTable).Rows.IndexOf(FindRow(Combo.ValueMember, value))
         Combo.Text = DisplayText(value)
     End Sub
 

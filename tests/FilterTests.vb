@@ -46,7 +46,8 @@ Public Class FilterTests
                                                 Dim values() As String = {"apple", "2.25"}
                                                 For i As Integer = 0 To 1
                                                     f.DataGrid1.CurrentCell = New DataGridCell(0, i)
-                                                    f.DataGrid1.Controls.OfType(Of DataGridComboBox).Single(Function(x) x.Visible).Text = values(i)
+                                                    Dim box As DataGridComboBox = f.DataGrid1.Controls.OfType(Of DataGridComboBox).Single(Function(x) x.Visible)
+                                                    box.SelectedIndex = box.FindStringExact(values(i)) ' as a click on the list does; apple is its first value
                                                 Next
                                             End Sub)
         Assert.Equal("Name = 'apple' and Price = 2.25", dlg.strCondition)
