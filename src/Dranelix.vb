@@ -45,14 +45,15 @@ Public Class Grid
         End Get
     End Property
     ''' <summary>
-    ''' A picture of what dg shows of dt: a cell for each value at the grid's cell bounds, a header
-    ''' for each column, the caption and the colours (black and white when BlackWhite is set).
+    ''' A picture of what dg shows of dt: a cell for each value of the rows of dt's DefaultView, in its
+    ''' order, at the grid's cell bounds, a header for each column, the caption and the colours (black
+    ''' and white when BlackWhite is set).
     ''' </summary>
     Public Sub New(ByVal dg As DataGrid, ByVal dt As DataTable, ByVal BlackWhite As Boolean)
         Me.BlackWhite = BlackWhite
         sFont = dg.Font
         sHeaderFont = dg.HeaderFont
-        rowCount = dt.Rows.Count
+        rowCount = dt.DefaultView.Count
         cols = dt.Columns.Count
         DgTbleStylePropSgn(dg)
         SetStyles_fromDg(dg, dt)
@@ -62,7 +63,7 @@ Public Class Grid
         For i = 0 To rowCount - 1
             For j = 0 To cols - 1
                 Cells(i, j) = New Cell(i, j, sFont, dg.TableStyles(0).GridColumnStyles(j).Alignment, _
-                    RectangleF.op_Implicit(dg.GetCellBounds(i, j)), dt.Rows(i)(j).ToString)
+                    RectangleF.op_Implicit(dg.GetCellBounds(i, j)), dt.DefaultView(i)(j).ToString)
             Next
         Next
         setheaders(dg, dt)

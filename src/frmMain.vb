@@ -345,10 +345,17 @@ Public Class frmMain
             If TypeOf cs Is DataGridDateTimeColumn Then cs.Width = Math.Max(DataGrid1.PreferredColumnWidth, TextRenderer.MeasureText("00/00/0000 ", DataGrid1.Font).Width)
             ts.GridColumnStyles.Add(cs)
         Next
-        ' The edit in progress ends as the grid ends one, so that no editor of the old style stays on screen.
-        If DataGrid1.TableStyles.Count > 0 And DataGrid1.CurrentRowIndex >= 0 Then DataGrid1.EndEdit(DataGrid1.TableStyles(0).GridColumnStyles(DataGrid1.CurrentCell.ColumnNumber), DataGrid1.CurrentRowIndex, False)
+        EndGridEdit()
         DataGrid1.TableStyles.Clear()
         DataGrid1.TableStyles.Add(ts)
+    End Sub
+
+    ''' <summary>
+    ''' Ends the edit in progress as the grid ends one, before its table style is replaced, so that no
+    ''' editor of the old style stays on screen.
+    ''' </summary>
+    Private Sub EndGridEdit()
+        If DataGrid1.TableStyles.Count > 0 And DataGrid1.CurrentRowIndex >= 0 Then DataGrid1.EndEdit(DataGrid1.TableStyles(0).GridColumnStyles(DataGrid1.CurrentCell.ColumnNumber), DataGrid1.CurrentRowIndex, False)
     End Sub
 
     ''' <summary>
@@ -546,7 +553,7 @@ Public Class frmMain
         If TypeOf src Is DataSet Then src = CType(src, DataSet).Tables(DataGrid1.DataMember)
         If TypeOf src Is DataView Then src = CType(src, DataView).Table
         PrintTable = TryCast(src, DataTable)
-        If PrintTable Is Nothing OrElse PrintTable.Rows.Count = 0 Then Return Nothing
+        If PrintTable Is Nothing OrElse PrintTable.DefaultView.Count = 0 Then Return Nothing
         Dim doc As New Printing.PrintDocument
         doc.DocumentName = DataGrid1.CaptionText
         AddHandler doc.BeginPrint, AddressOf GridDocument_BeginPrint
@@ -574,6 +581,7 @@ Public Class frmMain
     ''' The picture of the grid is taken as printing begins, in black and white for a printer without colour.
     ''' </summary>
     Private Sub GridDocument_BeginPrint(ByVal sender As Object, ByVal e As Printing.PrintEventArgs)
+        EndGridEdit()
         PrintGrid = New Grid(DataGrid1, PrintTable, Not CType(sender, Printing.PrintDocument).DefaultPageSettings.Color)
         ' The picture replaces the grid's table style with a plain one: the grid gets its own back.
         ApplyOptions()

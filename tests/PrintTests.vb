@@ -42,6 +42,17 @@ Public Class PrintTests
         Assert.Equal(Color.White, g.BackColor)
         Assert.Equal(Color.Black, g.ForeColor)
         Assert.Equal(Color.LightGray, g.AlternatingBackColor)
+
+        ' Only the rows that the grid shows, in the order that it shows them.
+        dt.Rows.Add(New Object() {"fig", 3})
+        dt.DefaultView.RowFilter = "Qty > 1"
+        dt.DefaultView.Sort = "Name"
+        dg.TableStyles.Clear()
+        dg.TableStyles.Add(ts)
+        g = New Grid(dg, dt, False)
+        Assert.Equal(2, g.Rows)
+        Assert.Equal("fig", g(0, 0).Text)
+        Assert.Equal("2", g(1, 1).Text)
         frm.Close()
     End Sub
 End Class
