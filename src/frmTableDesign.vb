@@ -298,9 +298,9 @@ Public Class frmTableDesign
 
         ' One connection serves every statement of this save and is closed before each exit below.
         Dim oraCn As New System.Data.OleDb.OleDbConnection(strConnect)
-        oraCn.Open()
         Dim sSQL As String
         Try
+            oraCn.Open()
             If bCreateTable Then
                 If TabControl1.SelectedTab.Text = "Grid" Then
                     sSQL = GetSQLCreate()
@@ -341,7 +341,7 @@ Public Class frmTableDesign
                             ' written, as in "(10)", and the default is put in single quotes.
                             sSQL += "(" & IIf(bTxt, Row("FieldPrecision").ToString & IIf(Not (Row("FieldScale").ToString = String.Empty), "," & Row("FieldScale").ToString, ""), Row("FieldLength").ToString) & ")"
                         End If
-                        sSQL += IIf(Row("FieldNullable") = 0, " Not Null", "") & IIf(Row("FieldDefault").ToString = String.Empty, "", " Default " & IIf(bTxt, "", "'") & Row("FieldDefault").ToString & IIf(bTxt, "", "'")) & ")"
+                        sSQL += IIf(Row("FieldNullable") = 0, " Not Null", "") & IIf(Row("FieldDefault").ToString = String.Empty, "", " Default " & IIf(bTxt, "", "'") & Row("FieldDefault").ToString.Replace("'", "''") & IIf(bTxt, "", "'")) & ")"
 
                         Dim oraCmdCreate As New OleDbCommand(sSQL, oraCn)
                         oraCmdCreate.ExecuteNonQuery()
@@ -382,10 +382,11 @@ Public Class frmTableDesign
                            Not (Row(6).ToString = headFieldArray(0).Item("FieldNullable").ToString) Or _
                            Not (Row(7).ToString = headFieldArray(0).Item("FieldDefault").ToString) Then
                             ' Each changed attribute is sent as its own Modify statement, and each
-                            ' is committed before the next one is tried.
-                            Dim finalSQL As String = "Alter Table " & TableName & " Modify (" & headFieldArray(0).Item("FieldName").ToString & " "
+                            ' is committed before the next one is tried. They name the column as
+                            ' loaded, since a rename is carried out only after them.
+                            Dim finalSQL As String = "Alter Table " & TableName & " Modify (" & Row("FieldName").ToString & " "
                             If Not (Row(7).ToString = headFieldArray(0).Item("FieldDefault").ToString) Then
-                                sSQL = finalSQL & " Default " & IIf(frmMain.XlsColDataType(headFieldArray(0).Item("FieldType").ToString) = 3, "", "'") & IIf(headFieldArray(0).Item("FieldDefault").ToString = String.Empty, "", headFieldArray(0).Item("FieldDefault").ToString) & IIf(frmMain.XlsColDataType(headFieldArray(0).Item("FieldType").ToString) = 3, "", "'") & ")"
+                                sSQL = finalSQL & " Default " & IIf(headFieldArray(0).Item("FieldDefault").ToString = String.Empty, "Null", IIf(frmMain.XlsColDataType(headFieldArray(0).Item("FieldType").ToString) = 3, "", "'") & headFieldArray(0).Item("FieldDefault").ToString.Replace("'", "''") & IIf(frmMain.XlsColDataType(headFieldArray(0).Item("FieldType").ToString) = 3, "", "'")) & ")"
 
                                 Dim oraCmdCreate As New OleDbCommand(sSQL, oraCn)
                                 oraCmdCreate.ExecuteNonQuery()
@@ -434,8 +435,9 @@ Public Class frmTableDesign
                             End If
 
                             ' A name change is carried out as add, copy and drop. The column is
-                            ' added under the new name with the new type, filled from the old
-                            ' column by an Update, and the old column is then dropped.
+                            ' added under the new name with the new type and default, filled from
+                            ' the old column by an Update, made Not Null if so, and the old column
+                            ' is then dropped.
                             ' Row("FieldName") here is still the loaded name, because dtDesHeader
                             ' is not bound to the grid and CheckTable only rewrites dtDesBody.
                             If Not (Row(1).ToString = headFieldArray(0).Item("FieldName").ToString) Then
@@ -445,6 +447,7 @@ Public Class frmTableDesign
                                 If Not (headFieldArray(0).Item("FieldLength").ToString = String.Empty) Or Not (headFieldArray(0).Item("FieldPrecision").ToString = String.Empty) Then
                                     sSQL += "(" & IIf(bTxt, headFieldArray(0).Item("FieldPrecision").ToString & IIf(Not (headFieldArray(0).Item("FieldScale").ToString = String.Empty), "," & headFieldArray(0).Item("FieldScale").ToString, ""), headFieldArray(0).Item("FieldLength").ToString) & ")"
                                 End If
+                                sSQL += IIf(headFieldArray(0).Item("FieldDefault").ToString = String.Empty, "", " Default " & IIf(bTxt, "", "'") & headFieldArray(0).Item("FieldDefault").ToString.Replace("'", "''") & IIf(bTxt, "", "'"))
 
                                 Dim oraCmdCreate As New OleDbCommand(sSQL, oraCn)
                                 oraCmdCreate.ExecuteNonQuery()
@@ -456,6 +459,14 @@ Public Class frmTableDesign
                                 oraCmdCreate = New OleDbCommand(sSQL, oraCn)
                                 oraCmdCreate.ExecuteNonQuery()
                                 oraCmdCreate.Cancel()
+
+                                ' Not Null is set once the values are in, as a table with rows
+                                ' refuses a new Not Null column that has no default.
+                                If headFieldArray(0).Item("FieldNullable") = 0 Then
+                                    oraCmdCreate = New OleDbCommand("Alter Table " & TableName & " Modify (" & headFieldArray(0).Item("FieldName").ToString & " Not Null)", oraCn)
+                                    oraCmdCreate.ExecuteNonQuery()
+                                    oraCmdCreate.Cancel()
+                                End If
 
                                 oraCmdCreate = New OleDbCommand("COMMIT", oraCn)
                                 oraCmdCreate.ExecuteNonQuery()
@@ -575,9 +586,15 @@ Public Class frmTableDesign
                                 RowGeneric(6) = IIf(RowGenericBase(ColBase).ToString = "Y", 1, 0)
                             Case "DATA_DEFAULT"
                                 If RowGenericBase(ColBase).ToString <> String.Empty Then
-                                    ' Strips the first and last character of the stored default,
-                                    ' so "'ABC'" (5 characters) becomes "ABC".
-                                    RowGeneric(7) = Mid(RowGenericBase(ColBase).ToString, 2, RowGenericBase(ColBase).ToString.Length - 2)
+                                    ' A quoted default loses its quotes, so "'ABC'" becomes "ABC"
+                                    ' and "'O''K'" becomes "O'K"; a number is kept as stored, and
+                                    ' NULL, left by a cleared default, means none.
+                                    Dim sDefault As String = RowGenericBase(ColBase).ToString.Trim
+                                    If sDefault.Length > 1 And sDefault.StartsWith("'") And sDefault.EndsWith("'") Then
+                                        RowGeneric(7) = Mid(sDefault, 2, sDefault.Length - 2).Replace("''", "'")
+                                    ElseIf UCase(sDefault) <> "NULL" Then
+                                        RowGeneric(7) = sDefault
+                                    End If
                                 End If
                         End Select
                     End If
@@ -586,6 +603,7 @@ Public Class frmTableDesign
             Next
 
         Catch ex As Exception
+            MessageBox.Show("Cannot load " & TableName & " Table Design" & ControlChars.Lf & ex.Message, "Dranelix", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
         oraCnBase.Close()
 
@@ -664,6 +682,8 @@ Public Class frmTableDesign
                 End If
             Next
         Catch ex As Exception
+            MessageBox.Show(ex.Message, "Dranelix", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Return False
         End Try
 
         Return True
@@ -690,7 +710,7 @@ Public Class frmTableDesign
                     If Not (Row("FieldLength").ToString = String.Empty) Or Not (Row("FieldPrecision").ToString = String.Empty) Then
                         sKey += "(" & IIf(bTxt, Row("FieldPrecision").ToString & IIf(Not (Row("FieldScale").ToString = String.Empty), "," & Row("FieldScale").ToString, ""), Row("FieldLength").ToString) & ")"
                     End If
-                    sKey += IIf(Row("FieldNullable") = 0, " Not Null", "") & IIf(Row("FieldDefault").ToString = String.Empty, "", " Default " & IIf(bTxt, "", "'") & Row("FieldDefault").ToString & IIf(bTxt, "", "'")) & ", " & ControlChars.Lf
+                    sKey += IIf(Row("FieldNullable") = 0, " Not Null", "") & IIf(Row("FieldDefault").ToString = String.Empty, "", " Default " & IIf(bTxt, "", "'") & Row("FieldDefault").ToString.Replace("'", "''") & IIf(bTxt, "", "'")) & ", " & ControlChars.Lf
                     ' PrimaryKey exists only when creating a table. This method is reached only in
                     ' that mode, since the Script tab is removed when editing.
                     If Row("PrimaryKey").ToString = "1" And Not (Row("FieldName").ToString = String.Empty) Then
