@@ -108,6 +108,7 @@ Namespace XLSCreate
 
         ' XF: font index; unused; number format with locked/hidden bits; alignment.
         Public Sub CloseFile()
+            If fs Is Nothing Then Exit Sub ' no file created: nothing to finish
             For Each k As Integer In xfs
                 Rec(fs, &H43, CByte(k \ &H4000 And 3), CByte(0), CByte((k \ &H100 And &H3F) + (k \ &H10000 And &HC0)), CByte(k And &HFF))
             Next

@@ -133,8 +133,8 @@ Public Class frmConvert
         End Try
     End Function
     ''' <summary>
-    ''' Disables Ok while exporting. The mdb failure paths enable it again before returning, and
-    ''' success closes the form.
+    ''' Disables Ok while exporting. Failures show their error and enable it again, and success
+    ''' closes the form.
     ''' </summary>
     Private Sub dlgSave_FileOk(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles dlgSave.FileOk
         btnOk.Enabled = False
@@ -244,6 +244,8 @@ Public Class frmConvert
             End Select
             Me.Close()
         Catch ex As Exception
+            MessageBox.Show(ex.Message, "Dranelix", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            btnOk.Enabled = True
         End Try
     End Sub
     ''' <summary>
@@ -415,6 +417,10 @@ Public Class frmConvert
                         insCmd.ExecuteNonQuery()
                         insCmd.Cancel()
                     Catch Ee As Exception
+                        MessageBox.Show(Ee.Message, "Dranelix", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                        conn.Close()
+                        btnOk.Enabled = True
+                        Exit Sub
                     End Try
                 Next rowData
             End If
@@ -504,6 +510,10 @@ Public Class frmConvert
                             myCommand.ExecuteNonQuery()
                             myCommand.Cancel()
                         Catch Ee As Exception
+                            MessageBox.Show(Ee.Message, "Dranelix", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                            connc.Close()
+                            btnOk.Enabled = True
+                            Exit Sub
                         End Try
                     Next rw
                     ' Descends into child relations only after this table's rows are inserted.
@@ -609,6 +619,10 @@ Public Class frmConvert
                         myCommand.ExecuteNonQuery()
                         myCommand.Cancel()
                     Catch Ee As Exception
+                        MessageBox.Show(Ee.Message, "Dranelix", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                        con.Close()
+                        btnOk.Enabled = True
+                        Exit Sub
                     End Try
                 Next rw
                 AccessChildRelationTableTransfer(mdbtbl2, con)
@@ -625,16 +639,17 @@ Public Class frmConvert
     Private Sub XML2Xls(Optional ByVal sng As Boolean = False)
         Dim RowCount As Integer, i As Integer, lastCount As Integer, ColCount As Integer = 1, colType As Integer, col As DataColumn
         Dim found As Boolean, row As DataRow, mdbtbl As DataTable = DBView.Table, ValType As Dranelix.XLSCreate.XLS_Create.ValueTypes
-        Dim Worksheet As XLSCreate.XLS_Create, tafter As Integer, fiInfo As IO.FileInfo
+        Dim Worksheet As XLSCreate.XLS_Create, tafter As Integer, fiInfo As IO.FileInfo, xlsfl As Dranelix.XLSCreate.XLS_Create
         Try
             'create Xls and start transferring
-            Dim xlsfl As Dranelix.XLSCreate.XLS_Create
             xlsfl = New XLSCreate.XLS_Create
             With xlsfl
                 lastCount = 1
                 Try
                     Kill(dlgSave.FileName)
                 Catch ex As Exception
+                    ' No file to delete is fine; a file that stays (read-only, open elsewhere) is an error.
+                    If IO.File.Exists(dlgSave.FileName) Then Throw
                 End Try
                 fiInfo = New IO.FileInfo(dlgSave.FileName)
                 If fiInfo.Exists Then
@@ -689,6 +704,9 @@ Public Class frmConvert
                 .CloseFile()
             End With
         Catch ex As Exception
+            xlsfl.CloseFile()
+            MessageBox.Show(ex.Message, "Dranelix", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            btnOk.Enabled = True
         End Try
         Exit Sub
     End Sub

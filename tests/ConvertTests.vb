@@ -104,6 +104,26 @@ Public Class ConvertTests
     End Sub
 
     <Fact>
+    Public Sub ExcelOverFileThatCannotBeDeletedShowsErrorAndKeepsIt()
+        Dim xls As String = Path.Combine(dir, "a.xls")
+        Dim chattr = Sub(flag As String) Process.Start(New ProcessStartInfo("chattr", flag & " """ & xls & """") With {.UseShellExecute = False}).WaitForExit()
+        Directory.CreateDirectory(dir)
+        File.WriteAllText(xls, "old")
+        chattr("+i") ' immutable: even root cannot delete it
+        ' Should the export wait for the file to go, free it after a minute so the run ends.
+        Dim free As New Threading.Timer(Sub()
+                                            chattr("-i")
+                                            File.Delete(xls)
+                                        End Sub, Nothing, 60000, -1)
+        Dim shown As String = Export(Table(), 4, xls)
+        free.Dispose()
+        chattr("-i")
+        Assert.Equal("Access to the path '" & xls & "' is denied.", shown)
+        Assert.Equal("old", File.ReadAllText(xls))
+        Directory.Delete(dir, True)
+    End Sub
+
+    <Fact>
     Public Sub AccessWithoutTemplateShowsMessageAndWritesNothing()
         Dim mdb As String = Path.Combine(dir, "a.mdb")
         Assert.False(File.Exists(GlobModl.strInstallDir & "AccessXML.dll"))
