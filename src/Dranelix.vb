@@ -100,8 +100,8 @@ Public Class Grid
         End Set
     End Property
     ''' <summary>
-    ''' Rebuilds the grid's single table style from the table's columns. Any exception ends the
-    ''' method without rethrowing; one thrown after Clear leaves the grid with no table styles.
+    ''' Rebuilds the grid's single table style from the table's columns. Any exception is passed on
+    ''' to the caller; one thrown after Clear leaves the grid with no table styles.
     ''' </summary>
     Private Sub SetStyles_fromDg(ByVal dg As DataGrid, ByVal dt As DataTable)
         Dim ts As New DataGridTableStyle
@@ -126,7 +126,7 @@ Public Class Grid
             Next
             dg.TableStyles.Add(ts)
         Catch ex As Exception
-            Exit Sub
+            Throw
         Finally
             g.Dispose()
         End Try
@@ -134,7 +134,7 @@ Public Class Grid
     ''' <summary>
     ''' Fills Headers(0) through Headers(Length - 2), so the final slot is not assigned here.
     ''' Headers and Cells must already be allocated, with a row 0 cell for each filled column.
-    ''' Exceptions are swallowed, and headers filled before a failure stay in place.
+    ''' Exceptions are passed on to the caller.
     ''' </summary>
     Private Sub setheaders(ByVal dg As DataGrid, ByVal dt As DataTable)
         Try
@@ -165,6 +165,7 @@ Public Class Grid
                 End If
             End If
         Catch ex As Exception
+            Throw
         End Try
     End Sub
     ''' <summary>

@@ -269,7 +269,7 @@ Partial Public Class frmFind
         GoTo SkipDuplicateRemoval                                 '09-456
       End If
       '
-      If InStr(funStr_Find, strNewEntry & " ^" & Chr(28)) > 0 Then
+      If InStr(" ^" & Chr(28) & funStr_Find, " ^" & Chr(28) & strNewEntry & " ^" & Chr(28)) > 0 Then
         ' A term already present with its terminator is not added again and keeps its old place.
         blnEntryIsRedundant = True
       End If
@@ -280,10 +280,11 @@ Partial Public Class frmFind
         ' The newest term goes first, so the drop-down lists the most recent term at the top.
         funStr_Find = strNewEntry & " ^" & Chr(28) & funStr_Find
         Dim intVeloIndex, intVeloCount As Integer     ' detarminds the end of the useful combo array
-        intVeloIndex = 1
+        intVeloIndex = -2
         intVeloCount = 1
         Do
-          ' Searching from 3 past the last hit steps over that terminator. When the loop exits
+          ' Searching from 3 past the last hit steps over that terminator; -2 makes the first
+          ' search start at 1, so a short newest term's terminator counts. When the loop exits
           ' with a count of 16, intVeloIndex holds the 15th terminator.
           intVeloIndex = InStr(intVeloIndex + 3, funStr_Find, " ^" & Chr(28))
           intVeloCount += 1
@@ -345,7 +346,7 @@ SkipDuplicateRemoval:
         GoTo SkipDuplicateRemoval                                 '09-456
       End If
       '
-      If InStr(funStr_Replace, strNewEntry & " ^" & Chr(28)) > 0 Then
+      If InStr(" ^" & Chr(28) & funStr_Replace, " ^" & Chr(28) & strNewEntry & " ^" & Chr(28)) > 0 Then
         blnEntryIsRedundant = True
       End If
       '
@@ -354,7 +355,7 @@ SkipDuplicateRemoval:
       Else
         funStr_Replace = strNewEntry & " ^" & Chr(28) & funStr_Replace
         Dim intVeloIndex, intVeloCount As Integer     '09-09444 detarminds the end of the useful combo array
-        intVeloIndex = 1
+        intVeloIndex = -2
         intVeloCount = 1
         Do
           intVeloIndex = InStr(intVeloIndex + 3, funStr_Replace, " ^" & Chr(28))

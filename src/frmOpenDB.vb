@@ -174,6 +174,7 @@ Public Class frmOpenDB
     Else
       txbxConnStr.Text = frmConnections.ConnStr
     End If
+    frmConnections.Dispose()
   End Sub
 
   Private Sub rbODBC_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles rbODBC.CheckedChanged
