@@ -633,7 +633,7 @@ Public Class frmConvert
 
     ''' <summary>
     ''' Writes an Excel file through XLS_Create. With sng, every root table and its nested child
-    ''' rows are written through XLS2Xls. Otherwise only DBView's table is written. Rows and columns
+    ''' rows are written through XLS2Xls. Otherwise only DBView's rows are written. Rows and columns
     ''' are 1-based, with the header in row 1 and data from row 2.
     ''' </summary>
     Private Sub XML2Xls(Optional ByVal sng As Boolean = False)
@@ -686,7 +686,7 @@ Public Class frmConvert
                         End If
                     Next
                     lastCount = lastCount + 1
-                    For Each row In mdbtbl.Rows
+                    For Each row In mdbtbl.Select(DBView.RowFilter, DBView.Sort)
                         ColCount = 1
                         For Each col In mdbtbl.Columns
                             If UCase(col.ColumnName) <> "ROWID" Then

@@ -94,12 +94,13 @@ Public Class ConvertTests
 
     <Fact>
     Public Sub ExcelWorkbookReadsBackInLibreOffice()
-        Dim xls As String = Path.Combine(dir, "a.xls")
-        Export(Table(), 4, xls)
+        Dim xls As String = Path.Combine(dir, "a.xls"), tbl As DataTable = Table()
+        tbl.DefaultView.Sort = "Qty DESC" ' the rows go in the grid's order
+        Export(tbl, 4, xls)
         ' Text cells come back quoted, numbers bare.
         Dim p As Process = Process.Start(New ProcessStartInfo("libreoffice", "--headless --convert-to ""csv:Text - txt - csv (StarCalc):44,34,76,1,,0,true"" --outdir """ & dir & """ """ & xls & """") With {.UseShellExecute = False})
         p.WaitForExit()
-        Assert.Equal({"""Name"",""Price"",""Qty""", """Pen, blue"",1.5,3", """<Ink>"",20,10"}, File.ReadAllLines(Path.Combine(dir, "a.csv")))
+        Assert.Equal({"""Name"",""Price"",""Qty""", """<Ink>"",20,10", """Pen, blue"",1.5,3"}, File.ReadAllLines(Path.Combine(dir, "a.csv")))
         Directory.Delete(dir, True)
     End Sub
 
