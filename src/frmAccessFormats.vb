@@ -24,9 +24,9 @@ Public Class frmAccessFormats
         Me.Close()
     End Sub
 
-    Private Sub frmAccessFormats_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Activated
+    Private Sub frmAccessFormats_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
-        Me.r2000.Select()
+        Me.r2000.Checked = True
     End Sub
 
 End Class

@@ -111,4 +111,14 @@ Public Class ConvertTests
         Assert.False(File.Exists(mdb))
         Directory.Delete(dir, True)
     End Sub
+
+    ''' <summary>The format dialog alone: the export goes on to OleDb, which no test may reach.</summary>
+    <Fact>
+    Public Sub AccessFormatOkWithoutPickingTakesAccess2000()
+        Dim frm As New frmAccessFormats
+        DatabaseTests.WhenOpen(Function(f) TypeOf f Is frmAccessFormats, Sub(f) DirectCast(f, frmAccessFormats).btnOk.PerformClick())
+        frm.ShowDialog()
+        Assert.True(frm.Result)
+        Assert.Equal("00", frm.format)
+    End Sub
 End Class
