@@ -32,6 +32,7 @@ Public Class frmFilter
                 ' preview is rebuilt.
                 tblXtra.Rows(0).Item(gTS.MappingName) = .Xpresn
                 Me.LoadRangeExprssn()
+                .Dispose()
             End With
         Catch excError As Exception
         End Try
@@ -49,6 +50,7 @@ Public Class frmFilter
 
                 tblXtra.Rows(0).Item(ColumnName) = .Xpresn
                 Me.LoadRangeExprssn()
+                .Dispose()
             End With
 
         Catch excError As Exception
@@ -73,6 +75,7 @@ Public Class frmFilter
 
                 tblXtra.Rows(0).Item(gTS.MappingName) = .Xpresn
                 Me.LoadRangeExprssn()
+                .Dispose()
             End With
         Catch excError As Exception
         End Try
@@ -200,9 +203,9 @@ Public Class frmFilter
                     ' "System.String" becomes "String".
                     nndx = xlstyp.XlsColDataType(Mid(DT.Rows(0).Item(dc).GetType.ToString, 8))
                     If nndx < 2 Then
-                        ' Single quotes in the value become double-quote characters so they cannot
-                        ' end the quoted literal early.
-                        condtn &= "'" & Replace(DT.Rows(0).Item(dc), "'", Chr(34)) & "'"
+                        ' Single quotes in the value are doubled so they cannot end the quoted
+                        ' literal early.
+                        condtn &= "'" & Replace(DT.Rows(0).Item(dc), "'", "''") & "'"
                     ElseIf nndx = 2 Then
                         Dim dtValue As Date = DT.Rows(0).Item(dc)
                         ' Dates are always written month/day/year without zero padding, whatever

@@ -14,8 +14,8 @@ Public Class frmFilterString
             ' Skips the "# " prefix. For example, "# contains^|^'ab'" has "^|^" at 11, so Mid(3,
             ' 8) gives "contains".
             ComboBox1.Text = Mid(Xpresn, 3, InStr(Xpresn, "^|^") - 3)
-            ' Strips the quotes added on save, and any apostrophe inside the value as well.
-            TextBox1.Text = Replace(Mid(Xpresn, InStr(Xpresn, "^|^") + 3), "'", "")
+            ' Strips the quotes added on save and undoes the doubling of apostrophes inside.
+            TextBox1.Text = Replace(Mid(Xpresn, InStr(Xpresn, "^|^") + 4, Len(Xpresn) - InStr(Xpresn, "^|^") - 4), "''", "'")
         End If
     End Sub
 
@@ -34,7 +34,7 @@ Public Class frmFilterString
                 Case "btnFilter"
                     Xpresn = ""
                     If ComboBox1.Text <> "" And TextBox1.Text <> "" Then
-                        Me.Xpresn = "# " & ComboBox1.Text & "^|^'" & TextBox1.Text & "'"
+                        Me.Xpresn = "# " & ComboBox1.Text & "^|^'" & Replace(TextBox1.Text, "'", "''") & "'"
                     End If
                     Me.Close()
             End Select

@@ -434,9 +434,9 @@ Public Class frmMain
     ''' 'month/day/year' dates become #month/day/year#.
     ''' </summary>
     Private Function FilterExpression(ByVal s As String) As String
-        s = System.Text.RegularExpressions.Regex.Replace(s, "\s*begins with\s*'([^']*)'", " LIKE '$1%'")
-        s = System.Text.RegularExpressions.Regex.Replace(s, "\s*ends with\s*'([^']*)'", " LIKE '%$1'")
-        s = System.Text.RegularExpressions.Regex.Replace(s, "\s*contains\s*'([^']*)'", " LIKE '%$1%'")
+        s = System.Text.RegularExpressions.Regex.Replace(s, "\s*begins with\s*'((?:[^']|'')*)'", " LIKE '$1%'")
+        s = System.Text.RegularExpressions.Regex.Replace(s, "\s*ends with\s*'((?:[^']|'')*)'", " LIKE '%$1'")
+        s = System.Text.RegularExpressions.Regex.Replace(s, "\s*contains\s*'((?:[^']|'')*)'", " LIKE '%$1%'")
         s = System.Text.RegularExpressions.Regex.Replace(s, "'(\d{1,2}/\d{1,2}/\d{4})'", "#$1#")
         Return s.Replace("!=", "<>")
     End Function

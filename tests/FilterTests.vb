@@ -54,6 +54,15 @@ Public Class FilterTests
         Assert.True(dlg.Filtered)
         Assert.Equal("Filter fruit", dlg.Text)
         Assert.Equal(1, Rows(main))
+        ' A value with an apostrophe keeps it.
+        DirectCast(main.DataGrid1.DataSource, DataTable).Rows.Add("cox's", 3.0, #1/1/2020#)
+        dlg = Filter(main, Sub(f)
+                               f.DataGrid1.CurrentCell = New DataGridCell(0, 0)
+                               Dim box As DataGridComboBox = f.DataGrid1.Controls.OfType(Of DataGridComboBox).Single(Function(x) x.Visible)
+                               box.SelectedIndex = box.FindStringExact("cox's")
+                           End Sub)
+        Assert.Equal("Name = 'cox''s'", dlg.strCondition)
+        Assert.Equal(1, Rows(main))
         main.Dispose()
     End Sub
 
