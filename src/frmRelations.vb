@@ -119,10 +119,11 @@ Public Class frmRelations
 			' shorter than 13 characters throws here; only the rest is compared with the table
 			' names in the link arrays.
 			If arrRelChild(n) = ChildForm.Name.Substring(13) Then
-				' An end of a link takes this form's position only while the other end is set; -10
-				' marks an end that is not set, and it stays -10 otherwise.
-				arrRelXLeft(n) = IIf(arrRelXRight(n) = -10, -10, ChildForm.Left)
-				arrRelYLeft(n) = IIf(arrRelYRight(n) = -10, -10, ChildForm.Top)
+				' An end of a link takes this form's position only while the link is open: the
+				' child's end is set when the link is made and -10 once a window closed it, while
+				' -10 at the referenced end only means that window has not moved yet.
+				arrRelXLeft(n) = IIf(arrRelXLeft(n) = -10, -10, ChildForm.Left)
+				arrRelYLeft(n) = IIf(arrRelYLeft(n) = -10, -10, ChildForm.Top)
 			End If
 			If arrRelParent(n) = ChildForm.Name.Substring(13) Then
 				arrRelXRight(n) = IIf(arrRelXLeft(n) = -10, -10, ChildForm.Left)

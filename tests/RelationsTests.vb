@@ -24,6 +24,9 @@ Public Class RelationsTests
         bg.DrawToBitmap(bmp, New Rectangle(0, 0, 400, 400))
         Assert.NotEqual(Color.Black.ToArgb, bmp.GetPixel(150, 155).ToArgb)
 
+        ' EMP's window moving before DEPT's keeps its end.
+        emp.Parent.Location = New Point(30, 40)
+        Assert.Equal(New Integer() {30, 40, -10, -10}, New Integer() {rel.arrRelXLeft(1), rel.arrRelYLeft(1), rel.arrRelXRight(1), rel.arrRelYRight(1)})
         dept.Parent.Location = New Point(290, 190)
         emp.Parent.Location = New Point(10, 120)
         Assert.Equal(New Integer() {10, 120, 290, 190}, New Integer() {rel.arrRelXLeft(1), rel.arrRelYLeft(1), rel.arrRelXRight(1), rel.arrRelYRight(1)})
