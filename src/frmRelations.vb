@@ -249,7 +249,7 @@ Public Class frmRelations
 						curTv.Nodes(0).Nodes(0).Expand()
 					End If
 				Catch Exc As Exception
-
+					MessageBox.Show(Exc.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Warning)
 				End Try
 			End If
 			If Mid(e.Node.Text, 1, 7) = "Indexes" Then
@@ -335,6 +335,7 @@ Public Class frmRelations
 					End If
 					curTv.Nodes(0).Nodes(2).Expand()
 				Catch ex As Exception
+					MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Warning)
 				End Try
 			End If
 			If Mid(e.Node.Text, 1, 10) = "Properties" Then
@@ -356,8 +357,9 @@ Public Class frmRelations
 						conn.Open()
 						dadpr = New OleDb.OleDbDataAdapter()
 						With dadpr
-							' Every row of the table is loaded just to count rows and columns.
-							Dim cmd As New OleDb.OleDbCommand("select * from " & curTabName, conn)
+							' Every row of the table is loaded just to count rows and columns. The name is
+							' quoted as the dictionary holds it.
+							Dim cmd As New OleDb.OleDbCommand("select * from """ & curTabName & """", conn)
 							cmd.CommandType = CommandType.Text
 							.SelectCommand = cmd
 							.Fill(dstbl)
@@ -378,6 +380,7 @@ Public Class frmRelations
 						curTv.Nodes(0).Nodes(3).Expand()
 					End If
 				Catch ex As Exception
+					MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Warning)
 				End Try
 			End If
 			' conn may still be Nothing when no branch opened it; any error from closing is
@@ -465,10 +468,12 @@ Public Class frmRelations
 									With dadpr
 										.TableMappings.Add("Table", curTabName & "_Constraint")
 										Dim sqlCmd As String
-										sqlCmd = "select table_name from USER_CONSTRAINTS where CONSTRAINT_NAME=?"
+										' The referenced constraint is looked up in its own schema.
+										sqlCmd = "select b.table_name from USER_CONSTRAINTS a, ALL_CONSTRAINTS b where a.CONSTRAINT_NAME=?" & _
+												 " and b.OWNER = a.R_OWNER and b.CONSTRAINT_NAME = a.R_CONSTRAINT_NAME"
 										Dim cmd As New OleDb.OleDbCommand(sqlCmd, conn)
 										cmd.CommandType = CommandType.Text
-										cmd.Parameters.AddWithValue("?", arrFld(jCol, 2))
+										cmd.Parameters.AddWithValue("?", oldConstr)
 										.SelectCommand = cmd
 										' Old rows are cleared first, so Rows(0) belongs to this
 										' constraint's referenced table.
@@ -531,7 +536,7 @@ Public Class frmRelations
 				End If
 			Next
 		Catch Exc As Exception
-
+			MessageBox.Show(Exc.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Warning)
 		End Try
 		Try
 			conn.Close()
