@@ -135,16 +135,16 @@ Public Class frmOptions
         Try
             With FontDialog1
                 .Font = frm.DataGrid1.Font
-                ' The dialog result is not checked, so on Cancel .Font still holds the grid font
-                ' set above.
-                .ShowDialog()
+                ' Cancel keeps the font chosen before.
+                If .ShowDialog() <> DialogResult.OK Then Return
                 CurrentDGFontName = .Font.Name
                 CurrentDGFontStyle = .Font.Style.ToString
                 ' CInt rounds to the nearest even integer, so 8.25 gives "8" and 9.5 gives "10".
                 CurrentDGFontSize = CStr(CInt(.Font.Size))
                 DataGridFont = .Font
             End With
-        Catch
+        Catch ex As Exception
+            MessageBox.Show(ex.Message, "Dranelix", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 End Class

@@ -41,6 +41,9 @@ Public Class OptionsTests
                                     f.chbAlter.Checked = False
                                     ' What the font dialog leaves behind.
                                     CurrentDGFontName = "DejaVu Serif" : CurrentDGFontStyle = "Bold" : CurrentDGFontSize = "12"
+                                    ' Cancel in the font dialog opened again keeps that choice.
+                                    DatabaseTests.WhenOpen(Function(g) g.Text = "Font", Sub(g) g.Close())
+                                    f.btnFont.PerformClick()
                                     f.btnOk.PerformClick()
                                 End Sub)
         main.MenuToolsOptions.PerformClick()
