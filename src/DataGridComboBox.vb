@@ -126,12 +126,13 @@ Public Class DataGridComboBox
     Private Sub ComboLeave(ByVal box As Object, ByVal e As System.EventArgs) Handles MyBase.Leave
         Dim Combo As ComboBox
         Combo = CType(box, ComboBox)
-        ' DataSource is read only on the first Leave and must be a DataTable. Until then
-        ' p_DataTable is Nothing, and the search in TextChanged fails quietly.
+        ' DataSource is read only on the first Leave after it is bound and must be a DataTable.
+        ' Until then p_DataTable is Nothing, and the search in TextChanged fails quietly.
         If first_time = False Then
-            first_time = True
+            first_time = Combo.DataSource IsNot Nothing
             p_DataTable = Combo.DataSource
         End If
+        If p_DataTable Is Nothing Then Exit Sub
         ' The copy keeps the rows, and the clone keeps only the structure.
         SaveDataTable = p_DataTable.Copy
         SaveMasterDataTable = p_DataTable.Clone

@@ -42,12 +42,14 @@ Public Class DateTimeBox
 
     ''' <summary>
     ''' A child control's key messages pass through here before the child handles them. This method
-    ''' only records the grid move in mNav. PerformNav carries out the move later.
+    ''' only records the grid move in mNav. PerformNav carries out the move later. Only key-up
+    ''' messages are read, so a press counts once and a typed character such as "(" (code 40, that of
+    ''' Down) is no key.
     ''' </summary>
     Protected Overrides Function ProcessKeyPreview(ByRef m As System.Windows.Forms.Message) As Boolean
 
         Try
-            If Me.box.forNavigation Then
+            If Me.box.forNavigation And m.Msg = &H101 Then
                 ' For key messages, WParam carries the virtual-key code, which matches the Keys
                 ' values.
                 Select Case m.WParam.ToInt32()

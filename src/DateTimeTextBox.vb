@@ -391,9 +391,9 @@ Public Class DateTimeTextBox
                 Exit Do
             End If
         Loop
-        ' Typing over a full selection starts from empty. Letters are excluded so the AM/PM toggle
-        ' keeps the selected value.
-        If Me.SelectedText = Me.Text And Not Char.IsLetter(e.KeyChar) Then
+        ' Typing over a full selection starts from empty. Only the keys taken below clear it, so a
+        ' refused key or the AM/PM toggle keeps the selected value.
+        If Me.SelectedText = Me.Text And (Char.IsDigit(e.KeyChar) Or e.KeyChar = _DelimiterChar Or e.KeyChar = Chr(Keys.Back)) Then
             LastDotPos = -1
             SplitterSeparator.Text = 0
             SplitterPosisition.Text = 0
@@ -572,7 +572,7 @@ Public Class DateTimeTextBox
                 Exit Do
             End If
         Loop
-        If Me.SelectedText = Me.Text Then
+        If Me.SelectedText = Me.Text And (Char.IsDigit(e.KeyChar) Or e.KeyChar = _DelimiterChar Or e.KeyChar = Chr(Keys.Back)) Then
             LastDotPos = -1
             SplitterSeparator.Text = 0
             SplitterPosisition.Text = 0
@@ -702,7 +702,7 @@ Public Class DateTimeTextBox
                 Exit Do
             End If
         Loop
-        If Me.SelectedText = Me.Text Then
+        If Me.SelectedText = Me.Text And (Char.IsDigit(e.KeyChar) Or e.KeyChar = _DelimiterChar Or e.KeyChar = Chr(Keys.Back)) Then
             LastDotPos = -1
             SplitterSeparator.Text = 0
             SplitterPosisition.Text = 0

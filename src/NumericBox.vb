@@ -29,13 +29,13 @@ Public Class NumericBox
     Dim firstKey As Boolean = False
 
     ''' <summary>
-    ''' Keys are acted on only while forNavigation is set. The inner box clears it on each key-up
-    ''' and text change, and it is set again below. Returning False lets every key still reach the
-    ''' box.
+    ''' Keys are acted on at key-up only, while forNavigation is set. The inner box clears it on each
+    ''' key-up and text change, and it is set again below. Returning False lets every key still reach
+    ''' the box.
     ''' </summary>
     Protected Overrides Function ProcessKeyPreview(ByRef m As System.Windows.Forms.Message) As Boolean
         Try
-            Select Case Me.box.forNavigation
+            Select Case Me.box.forNavigation And m.Msg = &H101
                 Case True
                     Select Case m.WParam.ToInt32
                         ' Enter moves right, or down when the cell is in the last visible column.

@@ -25,7 +25,7 @@ Public Class TextEdit
         ' key message.
         PreProcessKey = m.WParam.ToInt32()
 
-        ' Nothing converts to False as the Boolean result.
-        Return Nothing
+        ' The base raises KeyDown, KeyPress and KeyUp and lets the parent preview the key.
+        Return MyBase.ProcessKeyMessage(m)
     End Function
 End Class

@@ -102,4 +102,55 @@ Public Class ColumnEditorTests
         Assert.Equal(#3/15/2024#, t.Rows(0)("A"))
         grid.FindForm.Close()
     End Sub
+
+    <Fact>
+    Public Sub DateTimeBoxRefusedKeysKeepTextAndCell()
+        Dim t As DataTable = Table(GetType(Date), #1/2/2020#)
+        Dim grid As DataGrid = ShowGrid(t, New DataGridDateTimeColumn() With {.MappingName = "A"})
+        Dim dtb As DateTimeBox = grid.Controls.OfType(Of DateTimeBox).Single
+        ' The whole date is selected: a letter is refused and the date stays.
+        TypeKeys(dtb.box, "a")
+        Assert.Equal("01/02/2020", dtb.box.Text)
+        ' "(" is Shift+9; its character code, 40, is the key code of Down: leaving moves to no other row.
+        For Each m As Message In {Message.Create(dtb.box.Handle, &H100, New IntPtr(Keys.D9), IntPtr.Zero), Message.Create(dtb.box.Handle, &H102, New IntPtr(AscW("("c)), IntPtr.Zero), Message.Create(dtb.box.Handle, &H101, New IntPtr(Keys.D9), IntPtr.Zero)}
+            WndProc.Invoke(dtb.box, New Object() {m})
+        Next
+        Dim other As New TextBox
+        grid.FindForm.Controls.Add(other)
+        other.Focus()
+        Assert.Equal(0, grid.CurrentRowIndex)
+        ' The same for a time: a space is refused and the time stays.
+        Dim tb As New DateTimeTextBox With {.Stencil = DateTimeTextBox.Stencils.HHMM24, .Text = "12:34"}
+        grid.FindForm.Controls.Add(tb)
+        tb.SelectAll()
+        TypeKeys(tb, " ")
+        Assert.Equal("12:34", tb.Text)
+        grid.FindForm.Close()
+    End Sub
+
+    <Fact>
+    Public Sub TextEditColumnDownKeyMovesToNextRow()
+        Dim t As DataTable = Table(GetType(String), "abc")
+        t.Rows.Add("def", "y")
+        Dim col As New DataGridTextEditColumn With {.MappingName = "A"}
+        Dim grid As DataGrid = ShowGrid(t, col)
+        TypeKeys(col.Editor, "z")
+        WndProc.Invoke(col.Editor, New Object() {Message.Create(col.Editor.Handle, &H100, New IntPtr(Keys.Down), IntPtr.Zero)})
+        Assert.Equal(1, grid.CurrentRowIndex)
+        Assert.Equal("z", t.Rows(0)("A"))
+        grid.FindForm.Close()
+    End Sub
+
+    <Fact>
+    Public Sub ComboLeftBeforeItsListIsBound()
+        Dim frm As New Form
+        Dim combo As New DataGridComboBox
+        Dim other As New TextBox
+        frm.Controls.AddRange(New Control() {combo, other})
+        frm.Show()
+        combo.Focus()
+        other.Focus()
+        Assert.True(other.Focused)
+        frm.Close()
+    End Sub
 End Class
