@@ -325,6 +325,7 @@ Public Class DataGridComboBox
                 End If
                 box.Text = p_DataTable.Rows(.ReturnRow).Item(box.DisplayMember).ToString
                 box.Refresh()
+                .Dispose()
             End With
         Catch exp4 As Exception
         End Try
@@ -359,7 +360,7 @@ Public Class DataGridComboBox
                 Dim g As Graphics = Me.CreateGraphics
                 Dim pn1 As New Pen(Color.White, 2)
                 g.FillRectangle(textBrush, Me.ClientRectangle)
-                p_Button_Color = Color.LightBlue
+                If p_Button_Color.IsEmpty Then p_Button_Color = Color.LightBlue : ButtonBrush = New SolidBrush(p_Button_Color)
                 ' The button is 12 px wide, inset 3 px from the right, top and bottom edges.
                 ButtonRectangle = New Rectangle(Me.Width - 15, 3, 12, Me.Height - 6)
                 g.FillRectangle(ButtonBrush, ButtonRectangle)
@@ -380,6 +381,10 @@ Public Class DataGridComboBox
                     selectBrush = New SolidBrush(SystemColors.ControlText)
                 End If
                 g.FillPath(selectBrush, Graphic_Path)
+                selectBrush.Dispose()
+                Graphic_Path.Dispose()
+                pn1.Dispose()
+                g.Dispose()
 
         End Select
     End Sub

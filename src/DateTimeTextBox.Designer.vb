@@ -9,7 +9,8 @@ Partial Class DateTimeTextBox
     End Sub
     Private components As System.ComponentModel.Container = Nothing
     Private Sub InitializeComponent()
-        ToolTip1 = New System.Windows.Forms.ToolTip()
+        components = New System.ComponentModel.Container()
+        ToolTip1 = New System.Windows.Forms.ToolTip(components)
         Me.ResumeLayout()
     End Sub
     Private ToolTip1 As System.Windows.Forms.ToolTip

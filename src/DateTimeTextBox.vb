@@ -165,10 +165,11 @@ Public Class DateTimeTextBox
     ''' </summary>
     Protected Overrides Sub OnGotFocus(ByVal e As EventArgs)
         LastValueB4ChangeOnFocus = Me.Text
+        MyBase.OnGotFocus(e)
     End Sub
     ''' <summary>
     ''' Runs when focus leaves. Partial text is reverted, and empty text is kept unless notEmptyOnly
-    ''' is set. Out-of-range values are reverted. A parse failure is swallowed and the text kept.
+    ''' is set. Out-of-range values and text that does not parse are reverted.
     ''' </summary>
     Protected Overrides Sub OnLostFocus(ByVal e As System.EventArgs)
         Try
@@ -179,9 +180,8 @@ Public Class DateTimeTextBox
                 Exit Sub
             End If
             If _Stencil = Stencils.HHMM12 Or _Stencil = Stencils.HHMM24 Or _Stencil = Stencils.HHMMSS12 Or _Stencil = Stencils.HHMMSS24 Then
-                ' Hours up to 12 or 24 pass, so 24 passes in the 24-hour stencils and 00 passes in
-                ' both.
-                If CInt(Me.Text.Substring(0, 2)) > IIf(_Stencil = Stencils.HHMM12 Or _Stencil = Stencils.HHMMSS12, 12, 24) Then
+                ' Hours 1 to 12 pass in the 12-hour stencils and 0 to 23 in the 24-hour ones.
+                If CInt(Me.Text.Substring(0, 2)) > IIf(_Stencil = Stencils.HHMM12 Or _Stencil = Stencils.HHMMSS12, 12, 23) Or CInt(Me.Text.Substring(0, 2)) = 0 And (_Stencil = Stencils.HHMM12 Or _Stencil = Stencils.HHMMSS12) Then
                     Me.Text = LastValueB4ChangeOnFocus
                     Exit Sub
                 ElseIf CInt(Me.Text.Substring(3, 2)) > 59 Then
@@ -229,6 +229,9 @@ Public Class DateTimeTextBox
                 End If
             End If
         Catch ex As Exception
+            If Me.Text.Length > 0 Then Me.Text = LastValueB4ChangeOnFocus
+        Finally
+            MyBase.OnLostFocus(e)
         End Try
     End Sub
     ''' <summary>

@@ -19,7 +19,8 @@ Inherits TextBox
     'It can be modified using the Windows Form Designer.
     'Do not modify it using the code editor.
     Private Sub InitializeComponent()
-        Me.TT = New ToolTip
+        Me.components = New System.ComponentModel.Container
+        Me.TT = New ToolTip(Me.components)
         Me.ResumeLayout()
     End Sub
 End Class

@@ -166,6 +166,7 @@ Public Class NumericTextBox
 
     Protected Overrides Sub OnGotFocus(ByVal e As System.EventArgs)
         Memorytxt = Me.Text
+        MyBase.OnGotFocus(e)
     End Sub
     ''' <summary>
     ''' Checks run in this order: min, max, decimals, not-empty. The first failure ends the method.
@@ -208,10 +209,13 @@ Public Class NumericTextBox
                 End If
             End If
         Catch
+        Finally
+            MyBase.OnLostFocus(e)
         End Try
     End Sub
     Protected Overrides Sub OnKeyUp(ByVal e As KeyEventArgs)
         NumericTextBox_KeyUp(Me, e)
+        MyBase.OnKeyUp(e)
     End Sub
     ''' <summary>
     ''' Handles both key-up and TextChanged, so it usually runs twice per key.
@@ -286,7 +290,7 @@ Public Class NumericTextBox
                 If Me.pDecLen And intDelimiterPos.Text > 0 Then
                     ' With DecimalLength 2, typing at the end of "1.23" is refused, since two
                     ' digits already follow the delimiter.
-                    If ldot.Text >= Me.pDecLen And Me.SelectionStart > intDelimiterPos.Text Then
+                    If ldot.Text >= Me.pDecLen And Me.SelectionStart >= intDelimiterPos.Text Then
                         e.Handled = True
                         MsgInformation(IIf(Me.ErrMessageDigits = "", "Please enter " & Me.pDecLen & " digits after dot only", Me.ErrMessageDigits))
                         Exit Sub
@@ -334,6 +338,8 @@ Public Class NumericTextBox
                 End If
             End If
         Catch
+        Finally
+            MyBase.OnKeyPress(e)
         End Try
     End Sub
 
