@@ -165,10 +165,11 @@ Public Class DateTimeTextBox
     ''' </summary>
     Protected Overrides Sub OnGotFocus(ByVal e As EventArgs)
         LastValueB4ChangeOnFocus = Me.Text
+        MyBase.OnGotFocus(e)
     End Sub
     ''' <summary>
     ''' Runs when focus leaves. Partial text is reverted, and empty text is kept unless notEmptyOnly
-    ''' is set. Out-of-range values are reverted. A parse failure is swallowed and the text kept.
+    ''' is set. Out-of-range values and text that does not parse are reverted.
     ''' </summary>
     Protected Overrides Sub OnLostFocus(ByVal e As System.EventArgs)
         Try
@@ -179,9 +180,8 @@ Public Class DateTimeTextBox
                 Exit Sub
             End If
             If _Stencil = Stencils.HHMM12 Or _Stencil = Stencils.HHMM24 Or _Stencil = Stencils.HHMMSS12 Or _Stencil = Stencils.HHMMSS24 Then
-                ' Hours up to 12 or 24 pass, so 24 passes in the 24-hour stencils and 00 passes in
-                ' both.
-                If CInt(Me.Text.Substring(0, 2)) > IIf(_Stencil = Stencils.HHMM12 Or _Stencil = Stencils.HHMMSS12, 12, 24) Then
+                ' Hours 1 to 12 pass in the 12-hour stencils and 0 to 23 in the 24-hour ones.
+                If CInt(Me.Text.Substring(0, 2)) > IIf(_Stencil = Stencils.HHMM12 Or _Stencil = Stencils.HHMMSS12, 12, 23) Or CInt(Me.Text.Substring(0, 2)) = 0 And (_Stencil = Stencils.HHMM12 Or _Stencil = Stencils.HHMMSS12) Then
                     Me.Text = LastValueB4ChangeOnFocus
                     Exit Sub
                 ElseIf CInt(Me.Text.Substring(3, 2)) > 59 Then
@@ -229,6 +229,9 @@ Public Class DateTimeTextBox
                 End If
             End If
         Catch ex As Exception
+            If Me.Text.Length > 0 Then Me.Text = LastValueB4ChangeOnFocus
+        Finally
+            MyBase.OnLostFocus(e)
         End Try
     End Sub
     ''' <summary>
@@ -391,9 +394,9 @@ Public Class DateTimeTextBox
                 Exit Do
             End If
         Loop
-        ' Typing over a full selection starts from empty. Letters are excluded so the AM/PM toggle
-        ' keeps the selected value.
-        If Me.SelectedText = Me.Text And Not Char.IsLetter(e.KeyChar) Then
+        ' Typing over a full selection starts from empty. Only the keys taken below clear it, so a
+        ' refused key or the AM/PM toggle keeps the selected value.
+        If Me.SelectedText = Me.Text And (Char.IsDigit(e.KeyChar) Or e.KeyChar = _DelimiterChar Or e.KeyChar = Chr(Keys.Back)) Then
             LastDotPos = -1
             SplitterSeparator.Text = 0
             SplitterPosisition.Text = 0
@@ -572,7 +575,7 @@ Public Class DateTimeTextBox
                 Exit Do
             End If
         Loop
-        If Me.SelectedText = Me.Text Then
+        If Me.SelectedText = Me.Text And (Char.IsDigit(e.KeyChar) Or e.KeyChar = _DelimiterChar Or e.KeyChar = Chr(Keys.Back)) Then
             LastDotPos = -1
             SplitterSeparator.Text = 0
             SplitterPosisition.Text = 0
@@ -702,7 +705,7 @@ Public Class DateTimeTextBox
                 Exit Do
             End If
         Loop
-        If Me.SelectedText = Me.Text Then
+        If Me.SelectedText = Me.Text And (Char.IsDigit(e.KeyChar) Or e.KeyChar = _DelimiterChar Or e.KeyChar = Chr(Keys.Back)) Then
             LastDotPos = -1
             SplitterSeparator.Text = 0
             SplitterPosisition.Text = 0
