@@ -45,6 +45,8 @@ Public Class DBTreeView
 
     Private ds As DataSet = Nothing
     Private dscelltag As String = ""
+    ' The node StartNodeEdit opened the editor on; the click that ends the edit writes to it.
+    Private editnode As TreeNode = Nothing
     ''' <summary>
     ''' This records what the clipboard holds: 0 nothing, 1 a cell's text in xmlcellcopied, 2 a
     ''' row with its descendants in xmldscopied.
@@ -119,9 +121,8 @@ Public Class DBTreeView
 
                 Dim dtdref As String
 
-                ' This is rebuilt from TopStrings on every call. Header text kept only in
-                ' TopStringsEdit is therefore replaced each time the tree is rebuilt after a
-                ' row or field change.
+                ' This is rebuilt from TopStrings on every call. A header edit is written to
+                ' both, so it outlives the rebuild after a row or field change.
                 ReDim TopStringsEdit(TopStrings.Length - 1, 3)
                 For i = 0 To TopStrings.Length - 1
                     ' Each TopStrings entry has the form "<kind>^1^<name>^2^<value>^3^<DTD
@@ -371,7 +372,7 @@ Public Class DBTreeView
     ''' </summary>
     Public Sub DeleteXMLNode(ByVal currNode As TreeNode)
         ' The root and header nodes are never deleted.
-        If Not (currNode Is DBtrVw.TopNode) And (InStr(CType(currNode.Tag, String), "!TopStrings!") = 0) Then
+        If Not (currNode Is DBtrVw.Nodes(0)) And (InStr(CType(currNode.Tag, String), "!TopStrings!") = 0) Then
             Try
                 Dim intPosA As Integer
                 Dim sltbl, slcln As String
@@ -417,7 +418,7 @@ Public Class DBTreeView
     ''' header nodes are ignored.
     ''' </summary>
     Public Sub CopyXMLNode(ByVal currNode As TreeNode)
-        If Not (currNode Is DBtrVw.TopNode) And (InStr(CType(currNode.Tag, String), "!TopStrings!") = 0) Then
+        If Not (currNode Is DBtrVw.Nodes(0)) And (InStr(CType(currNode.Tag, String), "!TopStrings!") = 0) Then
             Dim intPosA As Integer
             Dim dscln, sltbl As String
             Dim i As Integer
@@ -435,14 +436,14 @@ Public Class DBTreeView
                         Dim newdt As DataTable
                         newdt = New DataTable
                         ' The copy holds a clone of the table's schema plus this one row, with
-                        ' values turned to strings. PasteXMLNode relies on the row being
-                        ' Tables(0).Rows(0) of the copy.
+                        ' its values as they are, empty ones too. PasteXMLNode relies on the row
+                        ' being Tables(0).Rows(0) of the copy.
                         newdt = ds.Tables(sltbl).Clone
                         xmldscopied.Tables.Add(newdt)
                         Dim drow2 As DataRow
                         drow2 = xmldscopied.Tables(sltbl).NewRow
                         For i = 0 To ds.Tables(sltbl).Columns.Count - 1
-                            drow2(i) = CStr(ds.Tables(sltbl).Rows(CInt(dscln))(i))
+                            drow2(i) = ds.Tables(sltbl).Rows(CInt(dscln))(i)
                         Next
                         xmldscopied.Tables(sltbl).Rows.Add(drow2)
                         ' Descendants are copied after the row is added, since their tables
@@ -485,7 +486,7 @@ Public Class DBTreeView
                     End If
                     drow = xmldscopied.Tables(rsons(l).Table.TableName).NewRow
                     For i = 0 To rsons(l).Table.Columns.Count - 1
-                        drow(i) = CStr(rsons(l)(i))
+                        drow(i) = rsons(l)(i)
                     Next
                     xmldscopied.Tables(rsons(l).Table.TableName).Rows.Add(drow)
                     AddRSr(rsons(l).Table, rsons(l), newdt)
@@ -510,7 +511,7 @@ Public Class DBTreeView
         If InStr(CType(currNode.Tag, String), "!TopStrings!") = 0 Then
             Try
 
-                If Mid(CType(currNode.Tag, String), 1, 7) = "^TABLE!" Or currNode Is DBtrVw.TopNode Then
+                If Mid(CType(currNode.Tag, String), 1, 7) = "^TABLE!" Or currNode Is DBtrVw.Nodes(0) Then
                     intPosA = InStr(CType(currNode.Tag, String), "^ROW!")
                     If intPosA > 0 And xlmint = 2 Then
                         sltbl = Mid(CType(currNode.Tag, String), 8, intPosA - 8)
@@ -592,16 +593,15 @@ Public Class DBTreeView
                         End If
                         drow = ds.Tables(sltbl).NewRow
                         For i = 0 To ds.Tables(sltbl).Columns.Count - 1
-                            ' The link to the parent is set to the parent's row index from its
-                            ' tag, so the relation holds only while parent _Id values equal
-                            ' row positions. The new row's own _Id is the row count before
-                            ' insertion, e.g. 5 for a table holding rows 0 to 4.
+                            ' The link to the parent is the _Id of the parent row its tag names.
+                            ' The new row's own _Id is one more than the largest in the table
+                            ' (0 in an empty one), so it stays unique after rows are deleted.
                             If ds.Tables(sltbl).Columns(i).ColumnName = sltblprnt + "_Id" And Not sltblprnt = "" Then
-                                drow(i) = CType(slclnprnt, Integer)
+                                drow(i) = ds.Tables(sltblprnt).Rows(CInt(slclnprnt))(sltblprnt + "_Id")
                             ElseIf ds.Tables(sltbl).Columns(i).ColumnName = sltbl + "_Id" Then
-                                drow(i) = ds.Tables(sltbl).Rows.Count
+                                drow(i) = If(ds.Tables(sltbl).Rows.Count = 0, 0, ds.Tables(sltbl).Compute("Max([" & sltbl & "_Id])", "") + 1)
                             Else
-                                drow(i) = CStr(xmldscopied.Tables(0).Rows(0)(i))
+                                drow(i) = xmldscopied.Tables(0).Rows(0)(i)
                             End If
                         Next
                         ' InsertAt with a position equal to the row count appends the row.
@@ -647,7 +647,7 @@ Public Class DBTreeView
     ''' <summary>
     ''' Copies the descendants of dr from the clipboard into ds, under the new row drN. Tables
     ''' missing in ds are cloned from the clipboard's schema. Each child's parent key comes from
-    ''' drN, and its own _Id is the table's row count before it is added.
+    ''' drN, and its own _Id is one more than the largest in its table.
     ''' </summary>
     Private Sub AddRSp(ByVal dt As DataTable, ByVal dr As DataRow, ByVal drN As DataRow)
         Dim i As Integer
@@ -671,9 +671,9 @@ Public Class DBTreeView
                         If newdt.Columns(i).ColumnName = dt.TableName + "_Id" Then
                             drow(i) = CStr(drN(dt.TableName + "_Id"))
                         ElseIf newdt.Columns(i).ColumnName = newdt.TableName + "_Id" Then
-                            drow(i) = ds.Tables(newdt.TableName).Rows.Count
+                            drow(i) = If(ds.Tables(newdt.TableName).Rows.Count = 0, 0, ds.Tables(newdt.TableName).Compute("Max([" & newdt.TableName & "_Id])", "") + 1)
                         Else
-                            drow(i) = CStr(rsons(l)(i))
+                            drow(i) = rsons(l)(i)
                         End If
                     Next
                     ds.Tables(newdt.TableName).Rows.Add(drow)
@@ -693,6 +693,7 @@ Public Class DBTreeView
             If eNode.GetNodeCount(True) = 0 Then
                 'sets up the textbox for editing 
                 dscelltag = eNode.Tag
+                editnode = eNode
                 TextBoxLabel.Visible = True
                 Dim boxWidth As Integer = eNode.Bounds.Width + 10
                 Dim boxHight As Integer = 50
@@ -788,7 +789,7 @@ Public Class DBTreeView
     End Sub
     ''' <summary>
     ''' A click on the tree closes the editor. If its text changed, the text is stored at the
-    ''' place named by the selected node's tag.
+    ''' place named by the edited node's tag, wherever the click moved the selection.
     ''' </summary>
     Private Sub DBtrVw_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles DBtrVw.Click
 
@@ -797,14 +798,14 @@ Public Class DBTreeView
         If TreeTextBox.Modified Then
             Try
                 With CType(sender, TreeView)
-                    Dim intPosA As Integer = InStr(CType(.SelectedNode.Tag, String), "^A!")
-                    Dim intPosB As Integer = InStr(CType(.SelectedNode.Tag, String), "^B!")
-                    Dim intPosC As Integer = InStr(CType(.SelectedNode.Tag, String), "^C!")
-                    Dim intPosD As Integer = InStr(CType(.SelectedNode.Tag, String), "^D!")
-                    Dim sltbl As String = Mid(CType(.SelectedNode.Tag, String), intPosA + 3, intPosB - intPosA - 3)
+                    Dim intPosA As Integer = InStr(CType(editnode.Tag, String), "^A!")
+                    Dim intPosB As Integer = InStr(CType(editnode.Tag, String), "^B!")
+                    Dim intPosC As Integer = InStr(CType(editnode.Tag, String), "^C!")
+                    Dim intPosD As Integer = InStr(CType(editnode.Tag, String), "^D!")
+                    Dim sltbl As String = Mid(CType(editnode.Tag, String), intPosA + 3, intPosB - intPosA - 3)
                     ' For header nodes, row and column are both the TopStrings index.
-                    Dim slcln As Integer = CInt(Mid(CType(.SelectedNode.Tag, String), intPosB + 3, intPosC - intPosB - 3))
-                    Dim slclnN As Integer = CInt(Mid(CType(.SelectedNode.Tag, String), intPosC + 3, intPosD - intPosC - 3))
+                    Dim slcln As Integer = CInt(Mid(CType(editnode.Tag, String), intPosB + 3, intPosC - intPosB - 3))
+                    Dim slclnN As Integer = CInt(Mid(CType(editnode.Tag, String), intPosC + 3, intPosD - intPosC - 3))
 
                     If sltbl = "!TopStrings!" Then
                         Dim intPosI, intPosII, intPosIII As Integer
@@ -823,34 +824,41 @@ Public Class DBTreeView
                                 Exit Do
                             End If
                         Loop
-                        DBtrVw.SelectedNode.Text = TreeTextBox.Text
+                        editnode.Text = TreeTextBox.Text
                         ' Each kind rebuilds its markup in TopStringsEdit column 0. The DTD
                         ' reference and declaration keep the other part from columns 1 and 2,
-                        ' so editing one leaves the other in place. Only TopStringsEdit
-                        ' changes; TopStrings keeps the loaded text.
-                        If Mid(CType(.SelectedNode.Tag, String), 1, intPosA - 1) = "DTD Reference" Then
+                        ' so editing one leaves the other in place. TopStrings takes the new
+                        ' text too, so a rebuild of the tree keeps the edit.
+                        If Mid(CType(editnode.Tag, String), 1, intPosA - 1) = "DTD Reference" Then
                             TopStringsEdit(slcln, 0) = "<!DOCTYPE " + Mid(TopStrings(slcln), intPosI + 3, intPosII - intPosI - 3) + " " + TreeTextBox.Text + IIf(Not TopStringsEdit(slcln, 2) = "", " [" & TopStringsEdit(slcln, 2) & "]", "") + ">"
                             TopStringsEdit(slcln, 1) = TreeTextBox.Text
-                        ElseIf Mid(CType(.SelectedNode.Tag, String), 1, intPosA - 1) = "DTD Declaration" Then
+                        ElseIf Mid(CType(editnode.Tag, String), 1, intPosA - 1) = "DTD Declaration" Then
                             TopStringsEdit(slcln, 0) = "<!DOCTYPE " + Mid(TopStrings(slcln), intPosI + 3, intPosII - intPosI - 3) + " " + TopStringsEdit(slcln, 1) + IIf(Not TreeTextBox.Text = "", " [" + TreeTextBox.Text + "]", "") + ">"
                             TopStringsEdit(slcln, 2) = TreeTextBox.Text
-                        ElseIf Mid(CType(.SelectedNode.Tag, String), 1, intPosA - 1) = "Comment" Then
+                        ElseIf Mid(CType(editnode.Tag, String), 1, intPosA - 1) = "Comment" Then
                             TopStringsEdit(slcln, 0) = "<!--" & Mid(TopStrings(slcln), intPosI + 3, intPosII - intPosI - 3) & " " & TreeTextBox.Text & "-->"
-                        ElseIf Mid(CType(.SelectedNode.Tag, String), 1, intPosA - 1) = "CDATA" Then
+                        ElseIf Mid(CType(editnode.Tag, String), 1, intPosA - 1) = "CDATA" Then
                             TopStringsEdit(slcln, 0) = "<![" & Mid(TopStrings(slcln), intPosI + 3, intPosII - intPosI - 3) & " [" & TreeTextBox.Text & "]]>"
                         Else
                             TopStringsEdit(slcln, 0) = "<?" & Mid(TopStrings(slcln), intPosI + 3, intPosII - intPosI - 3) & " " & TreeTextBox.Text & "?>"
                         End If
+                        If Mid(CType(editnode.Tag, String), 1, intPosA - 1) = "DTD Reference" Then
+                            TopStrings(slcln) = Mid(TopStrings(slcln), 1, intPosIII + 2) & TreeTextBox.Text
+                        Else
+                            TopStrings(slcln) = Mid(TopStrings(slcln), 1, intPosII + 2) & TreeTextBox.Text & Mid(TopStrings(slcln), intPosIII)
+                        End If
                     Else
-                        DBtrVw.SelectedNode.Text = TreeTextBox.Text
                         ds.Tables(sltbl).Rows(slcln).Item(slclnN) = TreeTextBox.Text
+                        editnode.Text = TreeTextBox.Text
                         ds.AcceptChanges()
                     End If
                     Modified = True
                     ChangesMade = True
                 End With
             Catch excp As Exception
-                'just do not update dataset
+                ' The dataset and the node keep the old value, e.g. for text the column's
+                ' type rejects.
+                MessageBox.Show(excp.Message, "Cannot change Field", MessageBoxButtons.OK, MessageBoxIcon.Error)
             End Try
             ' Reset so that the next click doesn't store the same text again.
             TreeTextBox.Modified = False
@@ -861,6 +869,7 @@ Public Class DBTreeView
         If e.KeyCode = Keys.Escape Then
             TreeTextBox.Visible = False
             TextBoxLabel.Visible = False
+            TreeTextBox.Modified = False
         End If
     End Sub
 
@@ -887,7 +896,7 @@ Public Class DBTreeView
                     ElseIf itmName = "Insert" Then
                         ' Root and header nodes can't take inserts, cuts, copies or deletes.
                         ' Header nodes are recognised through dscelltag.
-                        itm.Enabled = (Not DBtrVw.SelectedNode Is DBtrVw.TopNode) And (InStr(dscelltag, "!TopStrings!") = 0)
+                        itm.Enabled = (Not DBtrVw.SelectedNode Is DBtrVw.Nodes(0)) And (InStr(dscelltag, "!TopStrings!") = 0)
                         If itm.Enabled Then
                             Dim subItem As MenuItem
                             Dim subitmName As String
@@ -903,13 +912,13 @@ Public Class DBTreeView
                             Next
                         End If
                     ElseIf itmName = "Cut" Then
-                        itm.Enabled = (Not DBtrVw.SelectedNode Is DBtrVw.TopNode) And (InStr(dscelltag, "!TopStrings!") = 0)
+                        itm.Enabled = (Not DBtrVw.SelectedNode Is DBtrVw.Nodes(0)) And (InStr(dscelltag, "!TopStrings!") = 0)
                     ElseIf itmName = "Copy" Then
-                        itm.Enabled = (Not DBtrVw.SelectedNode Is DBtrVw.TopNode) And (InStr(dscelltag, "!TopStrings!") = 0)
+                        itm.Enabled = (Not DBtrVw.SelectedNode Is DBtrVw.Nodes(0)) And (InStr(dscelltag, "!TopStrings!") = 0)
                     ElseIf itmName = "Paste" Then
                         itm.Enabled = CanPaste(DBtrVw.SelectedNode)
                     ElseIf itmName = "Delete" Then
-                        itm.Enabled = (Not DBtrVw.SelectedNode Is DBtrVw.TopNode) And (InStr(dscelltag, "!TopStrings!") = 0)
+                        itm.Enabled = (Not DBtrVw.SelectedNode Is DBtrVw.Nodes(0)) And (InStr(dscelltag, "!TopStrings!") = 0)
                     ElseIf itmName = "Find" Then
                         itm.Enabled = True
                     ElseIf itmName = "Find Next" Then
@@ -983,12 +992,12 @@ Public Class DBTreeView
                     End With
                     drow = ds.Tables(sltbl).NewRow
                     For i = 0 To ds.Tables(sltbl).Columns.Count - 1
-                        ' As in PasteXMLNode, the parent link is the parent's row index and
-                        ' the new _Id is the row count before insertion.
+                        ' As in PasteXMLNode, the parent link is the parent row's _Id and the
+                        ' new _Id is one more than the largest in the table.
                         If ds.Tables(sltbl).Columns(i).ColumnName = sltblprnt + "_Id" And Not sltblprnt = "" Then
-                            drow(i) = CType(slclnprnt, Integer)
+                            drow(i) = ds.Tables(sltblprnt).Rows(CInt(slclnprnt))(sltblprnt + "_Id")
                         ElseIf ds.Tables(sltbl).Columns(i).ColumnName = sltbl + "_Id" Then
-                            drow(i) = ds.Tables(sltbl).Rows.Count
+                            drow(i) = If(ds.Tables(sltbl).Rows.Count = 0, 0, ds.Tables(sltbl).Compute("Max([" & sltbl & "_Id])", "") + 1)
                         Else
                             ' Other columns take the column's DefaultValue.
                             drow(i) = ds.Tables(sltbl).Columns(i).DefaultValue
@@ -1120,6 +1129,7 @@ Public Class DBTreeView
         Dim frmCFd As New frmFind
         frmCFd.Text = title
         frmCFd.ShowDialog()
+        frmCFd.Dispose()
         If frmCFd.Result Then MenuEditFindNext.PerformClick()
     End Sub
     Private Sub MenuEditFindNext_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuEditFindNext.Click
@@ -1183,7 +1193,7 @@ Public Class DBTreeView
                             ' Initialize leaves.
                             If IIf(blnMatchCase, slnode.Tag = FindStrings(ms), LCase(slnode.Tag) = LCase(FindStrings(ms))) Then
                                 If intCheckCase = 1 Then ' Replace
-                                    slnode.Text = Replace(slnode.Text, strFind, strReplace)
+                                    slnode.Text = Replace(slnode.Text, strFind, strReplace, , , IIf(blnMatchCase, CompareMethod.Binary, CompareMethod.Text))
                                     sltblcell = InStr(CType(slnode.Tag, String), "^A!")
                                     Dim stblcellcolumn As Integer = InStr(CType(slnode.Tag, String), "^B!")
                                     Dim intPosC As Integer = InStr(CType(slnode.Tag, String), "^C!")
@@ -1204,7 +1214,7 @@ Public Class DBTreeView
                                     slnode = DBtrVw.Nodes(0)
                                     Do While True
                                         If IIf(blnMatchCase, slnode.Tag = FindStrings(nn), LCase(slnode.Tag) = LCase(FindStrings(nn))) Then
-                                            slnode.Text = Replace(slnode.Text, strFind, strReplace)
+                                            slnode.Text = Replace(slnode.Text, strFind, strReplace, , , IIf(blnMatchCase, CompareMethod.Binary, CompareMethod.Text))
                                             sltblcell = InStr(CType(slnode.Tag, String), "^A!")
                                             Dim stblcellcolumn As Integer = InStr(CType(slnode.Tag, String), "^B!")
                                             Dim intPosC As Integer = InStr(CType(slnode.Tag, String), "^C!")
@@ -1244,6 +1254,7 @@ Public Class DBTreeView
                         Dim frmCFd As New frmFind
                         frmCFd.Text = IIf(intCheckCase = 0, "Find", "Replace")
                         frmCFd.ShowDialog()
+                        frmCFd.Dispose()
                         If frmCFd.Result Then MenuEditFindNext.PerformClick()
                     End If
                     blRplcAll = False
@@ -1280,7 +1291,7 @@ Public Class DBTreeView
                     Next
                     For i = 0 To rson.ItemArray.Length - 1
                         If Not rson.Table.Columns(i).ColumnMapping = MappingType.Hidden Then
-                            intPosO = InStr(rson(i).ToString, strFind)
+                            intPosO = IIf(blnMatchCase, InStr(rson(i).ToString, strFind), InStr(LCase(rson(i).ToString), LCase(strFind)))
                             If intPosO > 0 Then
                                 blnFound = True
                                 ReDim Preserve FindStrings(FindStrings.GetUpperBound(0) + 1)

@@ -42,13 +42,16 @@ Public Class XmlTests
         Return Nothing
     End Function
 
-    ''' <summary>Types text into the floating editor of a field node, then clicks the tree.</summary>
-    Private Shared Sub EditNode(ByVal tree As DBTreeView, ByVal node As TreeNode, ByVal text As String)
+    ''' <summary>Types text into the floating editor of a field node (then presses Escape if asked), then clicks the tree (on another node if given).</summary>
+    Private Shared Sub EditNode(ByVal tree As DBTreeView, ByVal node As TreeNode, ByVal text As String, Optional ByVal clicked As TreeNode = Nothing, Optional ByVal escape As Boolean = False)
+        Dim flags As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
         tree.TreeView.SelectedNode = node
         Assert.True(tree.StartNodeEdit(node))
         tree.TreeTextBox.Text = text
         tree.TreeTextBox.Modified = True
-        GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(tree.TreeView, New Object() {EventArgs.Empty})
+        If escape Then GetType(Control).GetMethod("OnKeyDown", flags).Invoke(tree.TreeTextBox, New Object() {New KeyEventArgs(Keys.Escape)})
+        If Not clicked Is Nothing Then tree.TreeView.SelectedNode = clicked
+        GetType(Control).GetMethod("OnClick", flags).Invoke(tree.TreeView, New Object() {EventArgs.Empty})
     End Sub
 
     <Fact>
@@ -110,6 +113,65 @@ Public Class XmlTests
     End Sub
 
     <Fact>
+    Public Sub AnEditGoesToTheEditedNodeUnlessEscapedAndOutlivesARebuild()
+        Dim path As String = ""
+        Dim frm As frmMain = OpenDoc(path)
+        Dim tree As DBTreeView = frm.DBTreeView1
+        Dim root As TreeNode = tree.TreeView.Nodes(0)
+        Dim customers As DataTable = tree.DataSet.Tables("customer")
+        ' The edit ends with a click that selects another node.
+        EditNode(tree, Child(Child(root, "customer"), "Oslo"), "Bergen", Child(Child(root, "customer", 1), "Rome"))
+        Assert.Equal("Bergen", customers.Rows(0)("city"))
+        Assert.Equal("Rome", customers.Rows(1)("city"))
+        EditNode(tree, Child(Child(root, "customer", 1), "Rome"), "Milan", escape:=True)
+        Assert.Equal("Rome", customers.Rows(1)("city"))
+
+        ' A header edit stays after an insert rebuilds the tree.
+        EditNode(tree, root.Nodes(1), "Prices")
+        tree.TreeView.SelectedNode = Child(root, "customer")
+        Answer(Sub(f) CType(f, frmPasteMsg).Button2.PerformClick())
+        tree.MenuEditInsert2.PerformClick()
+        Assert.Equal("Prices", tree.TreeView.Nodes(0).Nodes(1).Text)
+        Assert.Equal("<!-- Prices-->", tree.TopStringsEdit(1, 0))
+    End Sub
+
+    <Fact>
+    Public Sub InsertCopyAndPasteAfterADeletedRow()
+        Dim path As String = ""
+        Dim frm As frmMain = OpenDoc(path)
+        Dim tree As DBTreeView = frm.DBTreeView1
+        ' Delete Ann: Bob, now row 0, keeps customer_Id 1.
+        tree.TreeView.SelectedNode = Child(tree.TreeView.Nodes(0), "customer")
+        tree.MenuEditDelete.PerformClick()
+        Assert.Equal(1, tree.DataSet.Tables("customer").Rows.Count)
+
+        ' A new order after Bob's goes to Bob; a new customer after Bob gets a key of its own.
+        tree.TreeView.SelectedNode = Child(Child(tree.TreeView.Nodes(0), "customer"), "order")
+        Answer(Sub(f) CType(f, frmPasteMsg).Button2.PerformClick())
+        tree.MenuEditInsert2.PerformClick()
+        Assert.Equal(2, tree.DataSet.Tables("customer").Rows(0).GetChildRows("customer_order").Length)
+        tree.TreeView.SelectedNode = Child(tree.TreeView.Nodes(0), "customer")
+        Answer(Sub(f) CType(f, frmPasteMsg).Button2.PerformClick())
+        tree.MenuEditInsert2.PerformClick()
+        Assert.Equal(2, tree.DataSet.Tables("customer").Rows.Count)
+
+        ' Bob's row, scrolled to the top of the tree, is copied with its empty new order and pasted after the new customer.
+        frm.ClientSize = New Size(400, 150)
+        Dim bob As TreeNode = Child(tree.TreeView.Nodes(0), "customer")
+        tree.TreeView.SelectedNode = bob
+        tree.TreeView.TopNode = bob
+        Assert.Same(bob, tree.TreeView.TopNode)
+        tree.MenuEditCopy.PerformClick()
+        tree.TreeView.SelectedNode = Child(tree.TreeView.Nodes(0), "customer", 1)
+        Answer(Sub(f) CType(f, frmPasteMsg).Button2.PerformClick())
+        tree.MenuEditPaste.PerformClick()
+        Dim customers As DataTable = tree.DataSet.Tables("customer")
+        Assert.Equal(3, customers.Rows.Count)
+        Assert.Equal("Bob", customers.Rows(2)("name"))
+        Assert.Equal(2, customers.Rows(2).GetChildRows("customer_order").Length)
+    End Sub
+
+    <Fact>
     Public Sub FindAndReplaceAllThroughTheDialog()
         Dim path As String = ""
         Dim frm As frmMain = OpenDoc(path)
@@ -138,6 +200,18 @@ Public Class XmlTests
         Assert.Equal("Ink", orders.Rows(1)("item"))
         Assert.Equal("RomE", tree.DataSet.Tables("customer").Rows(1)("city"))
         Assert.True(tree.Modified)
+
+        ' Match case off: "N" is replaced in "Ann" and in the nested "PEn".
+        Answer(Sub(f)
+                   Dim fd As frmFind = CType(f, frmFind)
+                   fd.chbMatch.Checked = False
+                   fd.cbxFind.Text = "N"
+                   fd.cbxReplace.Text = "m"
+                   fd.btnReplaceAll.PerformClick()
+               End Sub, Sub(f) f.Close())
+        tree.MenuEditReplace.PerformClick()
+        Assert.Equal("Amm", tree.DataSet.Tables("customer").Rows(0)("name"))
+        Assert.Equal("PEm", orders.Rows(0)("item"))
     End Sub
 
     <Fact>
