@@ -162,6 +162,7 @@ Public Class XmlTests
         tree.TreeView.TopNode = bob
         Assert.Same(bob, tree.TreeView.TopNode)
         tree.MenuEditCopy.PerformClick()
+        Assert.True(tree.CanPaste(bob))
         tree.TreeView.SelectedNode = Child(tree.TreeView.Nodes(0), "customer", 1)
         Answer(Sub(f) CType(f, frmPasteMsg).Button2.PerformClick())
         tree.MenuEditPaste.PerformClick()
