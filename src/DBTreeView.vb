@@ -599,7 +599,7 @@ Public Class DBTreeView
                             If ds.Tables(sltbl).Columns(i).ColumnName = sltblprnt + "_Id" And Not sltblprnt = "" Then
                                 drow(i) = ds.Tables(sltblprnt).Rows(CInt(slclnprnt))(sltblprnt + "_Id")
                             ElseIf ds.Tables(sltbl).Columns(i).ColumnName = sltbl + "_Id" Then
-                                drow(i) = If(ds.Tables(sltbl).Rows.Count = 0, 0, ds.Tables(sltbl).Compute("Max([" & sltbl & "_Id])", "") + 1)
+                                drow(i) = NextId(ds.Tables(sltbl))
                             Else
                                 drow(i) = xmldscopied.Tables(0).Rows(0)(i)
                             End If
@@ -645,6 +645,13 @@ Public Class DBTreeView
         End If
     End Sub
     ''' <summary>
+    ''' The _Id for a new row of dt: one more than the largest, or 0 in an empty table, so it stays
+    ''' unique after rows are deleted.
+    ''' </summary>
+    Private Function NextId(ByVal dt As DataTable) As Integer
+        Return If(dt.Rows.Count = 0, 0, dt.Compute("Max([" & dt.TableName & "_Id])", "") + 1)
+    End Function
+    ''' <summary>
     ''' Copies the descendants of dr from the clipboard into ds, under the new row drN. Tables
     ''' missing in ds are cloned from the clipboard's schema. Each child's parent key comes from
     ''' drN, and its own _Id is one more than the largest in its table.
@@ -671,7 +678,7 @@ Public Class DBTreeView
                         If newdt.Columns(i).ColumnName = dt.TableName + "_Id" Then
                             drow(i) = CStr(drN(dt.TableName + "_Id"))
                         ElseIf newdt.Columns(i).ColumnName = newdt.TableName + "_Id" Then
-                            drow(i) = If(ds.Tables(newdt.TableName).Rows.Count = 0, 0, ds.Tables(newdt.TableName).Compute("Max([" & newdt.TableName & "_Id])", "") + 1)
+                            drow(i) = NextId(ds.Tables(newdt.TableName))
                         Else
                             drow(i) = rsons(l)(i)
                         End If
@@ -997,7 +1004,7 @@ Public Class DBTreeView
                         If ds.Tables(sltbl).Columns(i).ColumnName = sltblprnt + "_Id" And Not sltblprnt = "" Then
                             drow(i) = ds.Tables(sltblprnt).Rows(CInt(slclnprnt))(sltblprnt + "_Id")
                         ElseIf ds.Tables(sltbl).Columns(i).ColumnName = sltbl + "_Id" Then
-                            drow(i) = If(ds.Tables(sltbl).Rows.Count = 0, 0, ds.Tables(sltbl).Compute("Max([" & sltbl & "_Id])", "") + 1)
+                            drow(i) = NextId(ds.Tables(sltbl))
                         Else
                             ' Other columns take the column's DefaultValue.
                             drow(i) = ds.Tables(sltbl).Columns(i).DefaultValue
