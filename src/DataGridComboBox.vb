@@ -337,7 +337,7 @@ Public Class DataGridComboBox
             ' KeyCode never carries modifier bits, so a HotKey that includes Alt (262144,
             ' Keys.Alt) is matched by stripping that bit and checking e.Alt. Example: F2 + Alt is
             ' 262257, and 262257 - 262144 = 113, the code for F2.
-            If e.KeyCode = HotKey Or (e.Alt = True And e.KeyCode = CInt(HotKey) - 262144) Then
+            If e.KeyCode = HotKey Or (e.Alt = True And e.KeyCode = CInt(HotKey) - Keys.Alt) Then
                 Dim Combo As ComboBox
                 Combo = CType(box, ComboBox)
                 DataGridComboBoxCallDictionary(Combo)

@@ -313,8 +313,7 @@ Public Class Cell
         rowNum = RowNumber
         colNumber = ColumnNumber
         csv_ = cellfont
-        ' 0 is HorizontalAlignment.Left.
-        calign = 0
+        calign = HorizontalAlignment.Left
         RectLocation = location
         ctext = ""
     End Sub
@@ -324,7 +323,7 @@ Public Class Cell
         rowNum = RowNumber
         colNumber = ColumnNumber
         csv_ = cellfont
-        calign = 0
+        calign = HorizontalAlignment.Left
         RectLocation = location
         ctext = text
     End Sub
@@ -352,7 +351,7 @@ Public Class Header
     Public Sub New(ByVal ColumnNumber As Integer, ByVal Headerfont As Font, ByVal location As RectangleF, ByVal stext As String)
         _ColumnNumber = ColumnNumber
         Font = Headerfont
-        Alignment = 0
+        Alignment = HorizontalAlignment.Left
         RectLocation = location
         Text = stext
     End Sub

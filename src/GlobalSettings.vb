@@ -2,7 +2,7 @@ Option Explicit On
 Option Strict On
 Public Class EmbeddedSettings '內嵌設定檔
     ''' <summary>語言</summary>
-    Public Language As UiLanguage = CType(0, UiLanguage)
+    Public Language As UiLanguage = UiLanguage.English
 End Class
 
 Friend Module GlobalSettings
@@ -10,7 +10,7 @@ Friend Module GlobalSettings
     Public Settings As New EmbeddedSettings
 
     ''' <summary>
-    ''' Runs once before Settings is first used, replacing the zero default.
+    ''' Runs once before Settings is first used, replacing the English default.
     ''' </summary>
     Sub New()
         Settings.Language = UiLanguage.TraditionalChinese

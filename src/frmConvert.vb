@@ -171,7 +171,7 @@ Public Class frmConvert
                                         Case "txt"
                                             ' A separator follows every column except the table's
                                             ' last column index.
-                                            oStr = oStr + DBView.Table.Columns.Item(i).ColumnName + IIf(i = DBView.Table.Columns.Count - 1, "", Chr(9))
+                                            oStr = oStr + DBView.Table.Columns.Item(i).ColumnName + IIf(i = DBView.Table.Columns.Count - 1, "", vbTab)
                                         Case "csv"
                                             oStr = oStr + DBView.Table.Columns.Item(i).ColumnName + IIf(i = DBView.Table.Columns.Count - 1, "", ",")
                                         Case "htm"
@@ -187,7 +187,7 @@ Public Class frmConvert
                                     If UCase(DBView.Table.Columns.Item(i).ColumnName) <> "ROWID" Then
                                         Select Case lbl.Tag.ToString().Substring(0, 3)
                                             Case "txt"
-                                                oStr = oStr + rowData(i).ToString() + IIf(i = DBView.Table.Columns.Count - 1, "", Chr(9))
+                                                oStr = oStr + rowData(i).ToString() + IIf(i = DBView.Table.Columns.Count - 1, "", vbTab)
                                             Case "csv"
                                                 ' CSV values are not quoted, so commas inside a
                                                 ' value become periods to keep the column count,
@@ -808,7 +808,7 @@ Public Class frmConvert
                     For i = 0 To intArr(j) - 1
                         Select Case FileType
                             Case "txt"
-                                oStr = oStr & strArr(j, i) + IIf(i = DBView.Table.Columns.Count - 1, "", Chr(9))
+                                oStr = oStr & strArr(j, i) + IIf(i = DBView.Table.Columns.Count - 1, "", vbTab)
                             Case "csv"
                                 oStr = oStr & strArr(j, i) + IIf(i = DBView.Table.Columns.Count - 1, "", ",")
                             Case "htm"
@@ -825,7 +825,7 @@ Public Class frmConvert
                                 found = True
                                 Select Case FileType
                                     Case "txt"
-                                        oStr = oStr & row.Item(col).ToString() + IIf(col.Ordinal = mdbtbl.Columns.Count - 1, "", Chr(9))
+                                        oStr = oStr & row.Item(col).ToString() + IIf(col.Ordinal = mdbtbl.Columns.Count - 1, "", vbTab)
                                     Case "csv"
                                         oStr = oStr & Replace(row.Item(col).ToString(), ",", ".") + IIf(col.Ordinal = mdbtbl.Columns.Count - 1, "", ",")
                                     Case "htm"
@@ -864,7 +864,7 @@ Public Class frmConvert
             For i = 1 To TabCount
                 Select Case FileType
                     Case "txt"
-                        strComma = strComma + Chr(9)
+                        strComma = strComma + vbTab
                     Case "csv"
                         strComma = strComma + ","
                     Case "htm"
@@ -886,7 +886,7 @@ Public Class frmConvert
                             End If
                             Select Case FileType
                                 Case "txt"
-                                    pstStream = pstStream & rowz(i).ToString() + IIf(i = rowz.ItemArray.Length - 1, "", Chr(9))
+                                    pstStream = pstStream & rowz(i).ToString() + IIf(i = rowz.ItemArray.Length - 1, "", vbTab)
                                 Case "csv"
                                     pstStream = pstStream & Replace(rowz(i).ToString(), ",", ".") + IIf(i = rowz.ItemArray.Length - 1, "", ",")
                                 Case "htm"
