@@ -1381,13 +1381,13 @@ Public Class DBTreeView
     ''' </summary>
     Public Function FontValue(ByVal FontName As String) As FontStyle
         If InStr(UCase(FontName), "BOLD") > 0 And InStr(UCase(FontName), "ITALIC") > 0 Then
-            Return CType(FontStyle.Bold Or FontStyle.Italic, FontStyle)
+            Return FontStyle.Bold Or FontStyle.Italic
         ElseIf InStr(UCase(FontName), "ITALIC") > 0 Then
-            Return CType(FontStyle.Italic, FontStyle)
+            Return FontStyle.Italic
         ElseIf InStr(UCase(FontName), "BOLD") > 0 Then
-            Return CType(FontStyle.Bold, FontStyle)
+            Return FontStyle.Bold
         Else
-            Return CType(FontStyle.Regular, FontStyle)
+            Return FontStyle.Regular
         End If
     End Function
 #End Region

@@ -203,7 +203,6 @@ Public Class DataGridComboBox
 
         Try
             Dim i As Integer
-            Dim typedtext As udtComboBoxPart
             ' If no row's display text equals box.Text, i ends at Rows.Count, one past the last
             ' row. Example: with 10 rows and no match, StartRow is 10.
             For i = 0 To p_DataTable.Rows.Count - 1
@@ -211,7 +210,6 @@ Public Class DataGridComboBox
                     Exit For
                 End If
             Next i
-            typedtext.Text = i
             DictionaryDataGridForm = New frmDG()
             With DictionaryDataGridForm
                 .DGColumns = DictionaryGridColumns
@@ -268,7 +266,7 @@ Public Class DataGridComboBox
                 .Height = FormHeight
 
                 .Tbl = p_DataTable
-                .StartRow = typedtext.Text
+                .StartRow = i
                 .ShowDialog()
                 ' ChildFields must have at least one element. An empty first entry skips the key
                 ' copy.
@@ -358,7 +356,6 @@ Public Class DataGridComboBox
             Case &HF  ' 15 = The window needs to be repainted
 
                 Dim g As Graphics = Me.CreateGraphics
-                Dim pn1 As New Pen(Color.White, 2)
                 g.FillRectangle(textBrush, Me.ClientRectangle)
                 If p_Button_Color.IsEmpty Then p_Button_Color = Color.LightBlue : ButtonBrush = New SolidBrush(p_Button_Color)
                 ' The button is 12 px wide, inset 3 px from the right, top and bottom edges.
@@ -383,7 +380,6 @@ Public Class DataGridComboBox
                 g.FillPath(selectBrush, Graphic_Path)
                 selectBrush.Dispose()
                 Graphic_Path.Dispose()
-                pn1.Dispose()
                 g.Dispose()
 
         End Select

@@ -126,6 +126,6 @@ Public MustInherit Class DataGridControlColumn
 
     Protected Overloads Overrides Sub Paint(ByVal g As Graphics, ByVal bounds As Rectangle, ByVal source As CurrencyManager, ByVal rowNum As Integer, ByVal backBrush As Brush, ByVal foreBrush As Brush, ByVal alignToRight As Boolean)
         g.FillRectangle(backBrush, bounds)
-        g.DrawString(CellText(source, rowNum), DataGridTableStyle.DataGrid.Font, foreBrush, RectangleF.op_Implicit(bounds), OneLine)
+        g.DrawString(CellText(source, rowNum), DataGridTableStyle.DataGrid.Font, foreBrush, bounds, OneLine)
     End Sub
 End Class

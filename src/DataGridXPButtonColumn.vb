@@ -20,6 +20,6 @@ Public Class DataGridXPButtonColumn
 
     Protected Overloads Overrides Sub Paint(ByVal g As Graphics, ByVal bounds As Rectangle, ByVal source As CurrencyManager, ByVal rowNum As Integer, ByVal backBrush As Brush, ByVal foreBrush As Brush, ByVal alignToRight As Boolean)
         ControlPaint.DrawButton(g, bounds, ButtonState.Normal)
-        g.DrawString(CellText(source, rowNum), DataGridTableStyle.DataGrid.Font, foreBrush, RectangleF.op_Implicit(bounds), New StringFormat With {.Alignment = StringAlignment.Center, .LineAlignment = StringAlignment.Center})
+        g.DrawString(CellText(source, rowNum), DataGridTableStyle.DataGrid.Font, foreBrush, bounds, New StringFormat With {.Alignment = StringAlignment.Center, .LineAlignment = StringAlignment.Center})
     End Sub
 End Class

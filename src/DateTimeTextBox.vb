@@ -354,8 +354,7 @@ Public Class DateTimeTextBox
     ''' Callers read only Text from the returned copy.
     ''' </summary>
     Private Function MakeTextClone(ByVal String1 As String) As structButton
-        Dim tmpBtn As structButton = New structButton(String1), tmpThis As structButton
-        tmpThis = tmpBtn
+        Dim tmpThis As structButton = New structButton(String1)
         tmpThis.Text = String1
         tmpThis.BackColor = Me.BackColor
         tmpThis.ForeColor = Me.ForeColor

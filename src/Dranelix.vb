@@ -63,7 +63,7 @@ Public Class Grid
         For i = 0 To rowCount - 1
             For j = 0 To cols - 1
                 Cells(i, j) = New Cell(i, j, sFont, dg.TableStyles(0).GridColumnStyles(j).Alignment, _
-                    RectangleF.op_Implicit(dg.GetCellBounds(i, j)), dt.DefaultView(i)(j).ToString)
+                    dg.GetCellBounds(i, j), dt.DefaultView(i)(j).ToString)
             Next
         Next
         setheaders(dg, dt)
@@ -148,8 +148,6 @@ Public Class Grid
                     Dim hCs As DataGridColumnStyle
                     For j = 0 To Headers.Length - 2
                         hCs = dg.TableStyles(dt.TableName).GridColumnStyles(j)
-                        Dim rct As Rectangle
-                        Dim xrctf As RectangleF
                         ' With more than one row, the header takes row 0's rectangle as it is.
                         ' Otherwise the rectangle moves to the origin, and its width and height
                         ' are rounded to whole pixels, so 80.6 becomes 81.
@@ -157,9 +155,7 @@ Public Class Grid
                             Headers(j) = New Header(j, dg.HeaderFont, hCs.Alignment, New RectangleF( _
                             Cells(0, j).Location.X, Cells(0, j).Location.Y, Cells(0, j).Location.Width, Cells(0, j).Location.Height), hCs.HeaderText)
                         Else
-                            rct = New Rectangle(0, 0, CInt(Cells(0, j).Location.Width), CInt(Cells(0, j).Location.Height))
-                            xrctf = rct
-                            Headers(j) = New Header(j, dg.HeaderFont, hCs.Alignment, xrctf, hCs.HeaderText)
+                            Headers(j) = New Header(j, dg.HeaderFont, hCs.Alignment, New Rectangle(0, 0, CInt(Cells(0, j).Location.Width), CInt(Cells(0, j).Location.Height)), hCs.HeaderText)
                         End If
                     Next
                 End If

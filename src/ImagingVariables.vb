@@ -10,8 +10,7 @@ Partial Public Class ImagingVariables
             Dim ms As New IO.MemoryStream(ImgByte)
             Return Image.FromStream(ms)
         Catch ex As Exception
-            Dim imgBlank As Image = Nothing
-            Return imgBlank
+            Return Nothing
         End Try
     End Function
 

@@ -175,17 +175,14 @@ Public Class NumericTextBox
     ''' </summary>
     Protected Overrides Sub OnLostFocus(ByVal e As EventArgs)
         Try
-            Dim tid As Boolean
             If Me.pMinValue Then
-                tid = CDbl(IIf(Me.pDelimiterChar = ".", Me.Text, Replace(Me.Text, Me.pDelimiterChar, "."))) < Me.pMinValue
-                If tid Then
+                If CDbl(IIf(Me.pDelimiterChar = ".", Me.Text, Replace(Me.Text, Me.pDelimiterChar, "."))) < Me.pMinValue Then
                     Me.Text = Me.Memorytxt
                     Exit Sub
                 End If
             End If
             If Me.pMaxValue Then
-                tid = CDbl(IIf(Me.pDelimiterChar = ".", Me.Text, Replace(Me.Text, Me.pDelimiterChar, "."))) > Me.pMaxValue
-                If tid Then
+                If CDbl(IIf(Me.pDelimiterChar = ".", Me.Text, Replace(Me.Text, Me.pDelimiterChar, "."))) > Me.pMaxValue Then
                     Me.Text = Me.Memorytxt
                     Exit Sub
                 End If
@@ -222,19 +219,16 @@ Public Class NumericTextBox
     ''' </summary>
     Private Sub NumericTextBox_KeyUp(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.TextChanged
         Try
-            Dim tid As Boolean
             If Me.pMinValue Then
                 ' A value below the minimum is warned about only once the text is as long as the
                 ' minimum written out, so partial entries pass. For example, with minimum 100, "5"
                 ' and "50" raise no warning. The text itself is kept until focus is lost.
-                tid = CDbl(IIf(Me.pDelimiterChar = ".", Me.Text, Replace(Me.Text, Me.pDelimiterChar, "."))) < Me.pMinValue And Len(Me.Text) >= Len(CStr(Me.pMinValue))
-                If tid Then
+                If CDbl(IIf(Me.pDelimiterChar = ".", Me.Text, Replace(Me.Text, Me.pDelimiterChar, "."))) < Me.pMinValue And Len(Me.Text) >= Len(CStr(Me.pMinValue)) Then
                     MsgInformation(IIf(Me.ErrMessageMinValue = "", "Min value is " & Me.pMinValue, Me.ErrMessageMinValue))
                 End If
             End If
             If Me.pMaxValue Then
-                tid = CDbl(IIf(Me.pDelimiterChar = ".", Me.Text, Replace(Me.Text, Me.pDelimiterChar, "."))) > Me.pMaxValue
-                If tid Then
+                If CDbl(IIf(Me.pDelimiterChar = ".", Me.Text, Replace(Me.Text, Me.pDelimiterChar, "."))) > Me.pMaxValue Then
                     ' Exceeding the maximum undoes the last key press at once.
                     Me.Text = Memory
                     MsgInformation(IIf(Me.ErrMessageMaxValue = "", "Max value is " & Me.pMaxValue, Me.ErrMessageMaxValue))

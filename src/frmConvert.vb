@@ -143,7 +143,7 @@ Public Class frmConvert
             ' every root table with its child rows nested beneath each parent row.
             Select Case 1
                 Case 1
-                    Select Case CStr(lbl.Tag.ToString().Substring(0, 3))
+                    Select Case lbl.Tag.ToString().Substring(0, 3)
                         Case "txt", "csv", "htm"
                             Dim i As Integer
                             Dim o As OleDb.OleDbConnection
@@ -151,7 +151,7 @@ Public Class frmConvert
                             Dim col As DataColumn
                             Dim FileName As String, oStr As String
                             oStr = ""
-                            If CStr(lbl.Tag.ToString().Substring(0, 3)) = "htm" Then
+                            If lbl.Tag.ToString().Substring(0, 3) = "htm" Then
                                 ' The HTML preamble matches the one in XMLTableTransfer. Keep both
                                 ' in step.
                                 oStr = "<?xml version=""1.0""?>" & vbCrLf
@@ -162,7 +162,7 @@ Public Class frmConvert
                                 oStr = oStr & "<BODY bgColor=#ffffff>" & vbCrLf
                                 oStr = oStr & "<TABLE cellSpacing=0 cellPadding=0 width=""100%"" align=BLEEDLEFT border=0>" & vbCrLf
                             End If
-                            If CStr(lbl.Tag.ToString().Substring(0, 3)) = "htm" Then oStr = oStr & "<TR>" & vbCrLf
+                            If lbl.Tag.ToString().Substring(0, 3) = "htm" Then oStr = oStr & "<TR>" & vbCrLf
                             For i = 0 To DBView.Table.Columns.Count - 1
                                 ' Columns named ROWID in any letter case are left out of every
                                 ' format, in both the header and the data.
@@ -179,10 +179,10 @@ Public Class frmConvert
                                     End Select
                                 End If
                             Next i
-                            If CStr(lbl.Tag.ToString().Substring(0, 3)) = "htm" Then oStr = oStr & "</TR>"
+                            If lbl.Tag.ToString().Substring(0, 3) = "htm" Then oStr = oStr & "</TR>"
                             oStr = oStr & vbCrLf
                             For Each rowData In DBView
-                                If CStr(lbl.Tag.ToString().Substring(0, 3)) = "htm" Then oStr = oStr & "<TR>" & vbCrLf
+                                If lbl.Tag.ToString().Substring(0, 3) = "htm" Then oStr = oStr & "<TR>" & vbCrLf
                                 For i = 0 To DBView.Table.Columns.Count - 1
                                     If UCase(DBView.Table.Columns.Item(i).ColumnName) <> "ROWID" Then
                                         Select Case lbl.Tag.ToString().Substring(0, 3)
@@ -200,10 +200,10 @@ Public Class frmConvert
                                         End Select
                                     End If
                                 Next i
-                                If CStr(lbl.Tag.ToString().Substring(0, 3)) = "htm" Then oStr = oStr & "</TR>"
+                                If lbl.Tag.ToString().Substring(0, 3) = "htm" Then oStr = oStr & "</TR>"
                                 oStr = oStr & vbCrLf
                             Next rowData
-                            If CStr(lbl.Tag.ToString().Substring(0, 3)) = "htm" Then oStr = oStr & "</TABLE></BODY></HTML>"
+                            If lbl.Tag.ToString().Substring(0, 3) = "htm" Then oStr = oStr & "</TABLE></BODY></HTML>"
                             Try
                                 ' FileOpen in Binary mode does not truncate an existing file.
                                 ' Deleting it first stops bytes from a longer old file from being

@@ -187,7 +187,7 @@ Public Class frmFilter
         Dim condtn As String
         Dim xlstyp As Dranelix.frmMain = New Dranelix.frmMain
         Dim xprsn As String = ""
-        Dim DT As New DataTable
+        Dim DT As DataTable
 
 
         DT = CType(Me.DataGrid1.DataSource, DataTable)

@@ -112,7 +112,7 @@ Public Class frmRelations
 
 	Private Sub frmRelations_ChildResize(ByVal sender As Object, ByVal e As System.EventArgs)
 		FormChg = True
-		Dim ChildForm As New System.Windows.Forms.Form
+		Dim ChildForm As System.Windows.Forms.Form
 		ChildForm = sender
 		For n As Integer = 0 To arrRelChild.Length - 1
 			' Child form names carry a 13-character prefix before the table name, so a name
@@ -138,7 +138,7 @@ Public Class frmRelations
 
 	Private Sub frmRelations_ChildClose(ByVal sender As Object, ByVal e As System.EventArgs)
 		FormChg = True
-		Dim ChildForm As New System.Windows.Forms.Form
+		Dim ChildForm As System.Windows.Forms.Form
 		ChildForm = sender
 		For n As Integer = 0 To arrRelChild.Length - 1
 			' Closing either table's window sets all four coordinates of each of its links to -10.

@@ -70,7 +70,7 @@ Public Class frmTableDesign
         End If
 
         Try
-            Dim ColumnName1 As New DataColumn
+            Dim ColumnName1 As DataColumn
             Dim aRow As DataRow
             ColumnName1 = New DataColumn
             ColumnName1.DataType = System.Type.GetType("System.String")
@@ -529,7 +529,7 @@ Public Class frmTableDesign
 
         Try
             oraCnBase.Open()
-            Dim oraDataAdapter As New OleDbDataAdapter
+            Dim oraDataAdapter As OleDbDataAdapter
             Dim dtGenericOraBase, dtGenericOraBaseSum As New DataTable
             Dim RowGeneric, aRowS As DataRow
             Dim aRowH As DataRow()
