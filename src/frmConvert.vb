@@ -146,10 +146,8 @@ Public Class frmConvert
                     Select Case lbl.Tag.ToString().Substring(0, 3)
                         Case "txt", "csv", "htm"
                             Dim i As Integer
-                            Dim o As OleDb.OleDbConnection
                             Dim rowData As DataRowView
-                            Dim col As DataColumn
-                            Dim FileName As String, oStr As String
+                            Dim oStr As String
                             oStr = ""
                             If lbl.Tag.ToString().Substring(0, 3) = "htm" Then
                                 ' The HTML preamble matches the one in XMLTableTransfer. Keep both
@@ -256,11 +254,8 @@ Public Class frmConvert
     Public Sub XML2Mdb(Optional ByVal wholeXML As Boolean = False)
         Dim i As Integer
         Dim s As String, iStr As String
-        Dim o As OleDb.OleDbConnection
-        Dim c As OleDb.OleDbCommand
         Dim col As DataColumn
         Dim rowData As DataRowView
-        Dim FileName As String, FormatStr As String, sType As String, n As Integer
         Try
             Try
                 Kill(dlgSave.FileName)
@@ -332,7 +327,7 @@ Public Class frmConvert
             If wholeXML Then
                 RelationTableTransfer(conn)
             Else
-                Dim InsSql, CreatSql, colType, colName As String, mdbtbl As DataTable
+                Dim InsSql, CreatSql, colType, colName As String
                 ' Table names go through CreateFieldName with the "Table_" prefix, so a table
                 ' "Orders" becomes "Table_Orders".
                 InsSql = "Insert into " & CreateFieldName(DBView.Table.TableName, True) & " ("
@@ -434,7 +429,7 @@ Public Class frmConvert
     ''' </summary>
     Private Sub RelationTableTransfer(ByVal connc As OleDb.OleDbConnection)
         Try
-            Dim InsSql, CreatSql, colType, colName, iStr As String, mdbtbl As DataTable, rw As DataRow, myCommand As OleDb.OleDbCommand, col As DataColumn, i As Integer
+            Dim InsSql, CreatSql, colType, colName, iStr As String, mdbtbl As DataTable, rw As DataRow, myCommand As OleDb.OleDbCommand, col As DataColumn
             For Each mdbtbl In DBDataSet.Tables 'create relation tables in mdb
                 If mdbtbl.ParentRelations.Count = 0 Then
                     InsSql = "Insert into " & CreateFieldName(mdbtbl.TableName, True) & " ("
@@ -530,7 +525,7 @@ Public Class frmConvert
     ''' </summary>
     Private Sub AccessChildRelationTableTransfer(ByVal mdbtbl As DataTable, ByVal con As OleDb.OleDbConnection)
         Try
-            Dim InsSql, CreatSql, colType, colName, iStr As String, mdbtbl2 As DataTable, rw As DataRow, myCommand As OleDb.OleDbCommand, col As DataColumn, i As Integer, rel2 As DataRelation
+            Dim InsSql, CreatSql, colType, colName, iStr As String, mdbtbl2 As DataTable, rw As DataRow, myCommand As OleDb.OleDbCommand, col As DataColumn, rel2 As DataRelation
             For Each rel2 In mdbtbl.ChildRelations 'create relation tables in mdb
                 mdbtbl2 = rel2.ChildTable
                 InsSql = "Insert into " & CreateFieldName(mdbtbl2.TableName, True) & " ("
@@ -637,9 +632,9 @@ Public Class frmConvert
     ''' are 1-based, with the header in row 1 and data from row 2.
     ''' </summary>
     Private Sub XML2Xls(Optional ByVal sng As Boolean = False)
-        Dim RowCount As Integer, i As Integer, lastCount As Integer, ColCount As Integer = 1, colType As Integer, col As DataColumn
-        Dim found As Boolean, row As DataRow, mdbtbl As DataTable = DBView.Table, ValType As Dranelix.XLSCreate.XLS_Create.ValueTypes
-        Dim Worksheet As XLSCreate.XLS_Create, tafter As Integer, fiInfo As IO.FileInfo, xlsfl As Dranelix.XLSCreate.XLS_Create
+        Dim lastCount As Integer, ColCount As Integer = 1, col As DataColumn
+        Dim row As DataRow, mdbtbl As DataTable = DBView.Table, ValType As Dranelix.XLSCreate.XLS_Create.ValueTypes
+        Dim tafter As Integer, fiInfo As IO.FileInfo, xlsfl As Dranelix.XLSCreate.XLS_Create
         Try
             'create Xls and start transferring
             xlsfl = New XLSCreate.XLS_Create
@@ -758,7 +753,7 @@ Public Class frmConvert
         Try
             Dim rtf2 As DataRelation
             With Worksheet
-                Dim col, colx As DataColumn, rowx() As DataRow, row2 As DataRow, i, j As Integer, found As Boolean, ValType As XLSCreate.XLS_Create.ValueTypes, dt As DataTable = Nothing
+                Dim rowx() As DataRow, row2 As DataRow, i, j As Integer, ValType As XLSCreate.XLS_Create.ValueTypes, dt As DataTable = Nothing
                 For Each rtf2 In mdbtbl.ChildRelations
                     rowx = row.GetChildRows(rtf2)
                     For Each row2 In rowx
@@ -788,7 +783,7 @@ Public Class frmConvert
     ''' </summary>
     Private Function XMLTableTransfer(ByVal FileType As String) As String
         Try
-            Dim oStr As String = "", mdbtbl As DataTable, i, j As Integer, col, colx As DataColumn, row As DataRow, found As Boolean
+            Dim oStr As String = "", mdbtbl As DataTable, i, j As Integer, col As DataColumn, row As DataRow, found As Boolean
             'The Start:
             If FileType = "htm" Then
                 oStr = "<?xml version=""1.0""?>" & vbCrLf
@@ -979,7 +974,7 @@ Public Class frmConvert
     ''' </summary>
     Private Function FillChildCaptions(ByVal mdbtbl As DataTable, ByVal tblCol As Integer, ByVal totalCols As Integer) As Integer
         Try
-            Dim col As DataColumn, rw As DataRelation, rw12 As DataRow, myCommand As OleDb.OleDbCommand, colx As DataColumn, tmpCount As Integer
+            Dim col As DataColumn, tmpCount As Integer
             tmpCount = tblCol
             For Each rtf As DataRelation In mdbtbl.ChildRelations
                 For Each col In rtf.ChildTable.Columns

@@ -175,11 +175,9 @@ Public Class frmRelations
 
 			Dim dadpr As New OleDb.OleDbDataAdapter()
 			Dim dstbl As New DataTable
-			Dim dstbt As New DataTable
 			Dim nd As TreeNode
-			Dim dr, drt As DataRow
+			Dim dr As DataRow
 			Dim dc As DataColumn
-			Dim cNode As Integer = 1
 			Dim cItem As Integer = 0
 			Dim jCol As Integer = 0
 			Dim curTabName As String
@@ -287,7 +285,6 @@ Public Class frmRelations
 
 						If dstbl.Rows.Count <> 0 Then
 							Dim oldInd As String
-							Dim MaxRow As Integer = dstbl.Rows.Count
 							cItem = 0
 							For Each dr In dstbl.Rows
 								' Rows come sorted by index and column position, so the first row
@@ -400,7 +397,6 @@ Public Class frmRelations
 		Dim nd As TreeNode
 		Dim dr, drt As DataRow
 		Dim dc As DataColumn
-		Dim cNode As Integer = 1
 		Dim cItem As Integer = 0
 		Dim jCol As Integer = 0
 		Dim curTabName As String

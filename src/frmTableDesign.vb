@@ -530,10 +530,9 @@ Public Class frmTableDesign
         Try
             oraCnBase.Open()
             Dim oraDataAdapter As OleDbDataAdapter
-            Dim dtGenericOraBase, dtGenericOraBaseSum As New DataTable
+            Dim dtGenericOraBase As New DataTable
             Dim RowGeneric, aRowS As DataRow
             Dim aRowH As DataRow()
-            Dim lCounting As Integer = 1
 
             oraDataAdapter = New OleDbDataAdapter
             Dim oraCmdBase As New OleDbCommand("select * from user_tab_columns where table_name=? order by column_id", oraCnBase)
