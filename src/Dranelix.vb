@@ -8,7 +8,7 @@ Public Class Grid
     ''' <summary>
     ''' There is no bounds check here; an invalid column throws.
     ''' </summary>
-    Default Public ReadOnly Property DefltPrprt(ByVal Column As Integer) As Header
+    Default Public ReadOnly Property Item(ByVal Column As Integer) As Header
         Get
             Return Headers(Column)
         End Get
@@ -55,7 +55,7 @@ Public Class Grid
         sHeaderFont = dg.HeaderFont
         rowCount = dt.DefaultView.Count
         cols = dt.Columns.Count
-        DgTbleStylePropSgn(dg)
+        SetColors_fromDg(dg)
         SetStyles_fromDg(dg, dt)
         ReDim Cells(rowCount - 1, cols - 1)
         ReDim Headers(cols)
@@ -72,7 +72,7 @@ Public Class Grid
     ''' Out-of-range indexes return Nothing on read and are ignored on write. Cells must be
     ''' allocated first, or GetUpperBound throws.
     ''' </summary>
-    Default Public Property DefltPrprt(ByVal RowNumber As Integer, ByVal ColumnNumber As Integer) As Cell
+    Default Public Property Item(ByVal RowNumber As Integer, ByVal ColumnNumber As Integer) As Cell
         Get
             If RowNumber < 0 OrElse ColumnNumber < 0 _
             OrElse RowNumber > Cells.GetUpperBound(0) _
@@ -94,7 +94,7 @@ Public Class Grid
     ''' The target slot comes from the key cell's own RowNumber and ColumnNumber. Unlike the row and
     ''' column indexer, this has no bounds check, so an out-of-range cell throws.
     ''' </summary>
-    Default Public WriteOnly Property DefltPrprt(ByVal cell As Cell) As Cell
+    Default Public WriteOnly Property Item(ByVal cell As Cell) As Cell
         Set(ByVal Value As Cell)
             Cells(cell.RowNumber, cell.ColumnNumber) = Value
         End Set
@@ -167,7 +167,7 @@ Public Class Grid
     ''' Reads TableStyles(0), so the grid needs at least one table style or this throws. BlackWhite
     ''' must be set before the call.
     ''' </summary>
-    Private Sub DgTbleStylePropSgn(ByVal dg As DataGrid)
+    Private Sub SetColors_fromDg(ByVal dg As DataGrid)
         If BlackWhite Then
             HeaderBackColor = Color.FloralWhite
             HeaderForeColor = Color.Black
@@ -204,13 +204,13 @@ Public Class Cell
             ctext = Value
         End Set
     End Property
-    Private csv_ As Drawing.Font
+    Private font_ As Drawing.Font
     Public Property Font() As Drawing.Font
         Get
-            Return csv_
+            Return font_
         End Get
         Set(ByVal Value As Drawing.Font)
-            csv_ = Value
+            font_ = Value
         End Set
     End Property
     Private location_ As RectangleF
@@ -288,7 +288,7 @@ Public Class Cell
     ByVal align As Windows.Forms.HorizontalAlignment, ByVal location As RectangleF, ByVal text As String)
         rowNum = RowNumber
         colNumber = ColumnNumber
-        csv_ = cellfont
+        font_ = cellfont
         calign = align
         RectLocation = location
         ctext = text
@@ -298,7 +298,7 @@ Public Class Cell
     ByVal align As Windows.Forms.HorizontalAlignment, ByVal location As RectangleF)
         rowNum = RowNumber
         colNumber = ColumnNumber
-        csv_ = cellfont
+        font_ = cellfont
         calign = align
         RectLocation = location
         ctext = ""
@@ -308,7 +308,7 @@ Public Class Cell
     ByVal location As RectangleF)
         rowNum = RowNumber
         colNumber = ColumnNumber
-        csv_ = cellfont
+        font_ = cellfont
         calign = HorizontalAlignment.Left
         RectLocation = location
         ctext = ""
@@ -318,7 +318,7 @@ Public Class Cell
     ByVal location As RectangleF, ByVal text As String)
         rowNum = RowNumber
         colNumber = ColumnNumber
-        csv_ = cellfont
+        font_ = cellfont
         calign = HorizontalAlignment.Left
         RectLocation = location
         ctext = text
