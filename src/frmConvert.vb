@@ -67,7 +67,7 @@ Public Class frmConvert
         Catch ex As Exception
         End Try
     End Sub
-    Private Sub cmdCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCancel.Click
+    Private Sub btnCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCancel.Click
         Me.Close()
     End Sub
     Private Sub btnHelp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnHelp.Click
@@ -78,7 +78,7 @@ Public Class frmConvert
     ''' The XP buttons have DialogResult None, and the form sets no AcceptButton or CancelButton.
     ''' Enter and Escape in the list are therefore forwarded to the buttons here.
     ''' </summary>
-    Private Sub frmConvert_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles ListView1.KeyDown
+    Private Sub ListView1_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles ListView1.KeyDown
         If e.KeyCode = Keys.Enter Then
             btnOk.PerformClick()
         ElseIf e.KeyCode = Keys.Escape Then
@@ -627,11 +627,11 @@ Public Class frmConvert
     End Sub
 
     ''' <summary>
-    ''' Writes an Excel file through XLS_Create. With sng, every root table and its nested child
+    ''' Writes an Excel file through XLS_Create. With wholeXML, every root table and its nested child
     ''' rows are written through XLS2Xls. Otherwise only DBView's rows are written. Rows and columns
     ''' are 1-based, with the header in row 1 and data from row 2.
     ''' </summary>
-    Private Sub XML2Xls(Optional ByVal sng As Boolean = False)
+    Private Sub XML2Xls(Optional ByVal wholeXML As Boolean = False)
         Dim lastCount As Integer, ColCount As Integer = 1, col As DataColumn
         Dim row As DataRow, mdbtbl As DataTable = DBView.Table, ValType As Dranelix.XLSCreate.XLS_Create.ValueTypes
         Dim tafter As Integer, fiInfo As IO.FileInfo, xlsfl As Dranelix.XLSCreate.XLS_Create
@@ -669,7 +669,7 @@ Public Class frmConvert
                 .SetFooter("DrareRen (C) Copyright 2005")
                 .SetFont("Arial", 10, XLSCreate.XLS_Create.FontFormatting.Regular)
                 .SetFont("Arial", 10, XLSCreate.XLS_Create.FontFormatting.Bold)
-                If sng Then
+                If wholeXML Then
                     XLS2Xls(xlsfl)
                 Else
                     ColCount = 1
@@ -733,7 +733,7 @@ Public Class frmConvert
                             tafter = tafter + 1
                             ' Child rows go below their parent row. The returned value is the next
                             ' free row.
-                            tafter = ReportHTMLTableRows(mdbtbl, row, Worksheet, tafter, 1)  'add data to xls file
+                            tafter = ReportXlsTableRows(mdbtbl, row, Worksheet, tafter, 1)  'add data to xls file
                         Next row
                         lastCount = lastCount + 1
                     End If
@@ -749,7 +749,7 @@ Public Class frmConvert
     ''' right (TabCount), and Hidden-mapped columns are left out. Returns the next free row, or 0 on
     ''' any error.
     ''' </summary>
-    Private Function ReportHTMLTableRows(ByVal mdbtbl As DataTable, ByVal row As DataRow, ByVal Worksheet As XLSCreate.XLS_Create, ByVal tafter As Integer, ByVal TabCount As Integer) As Integer
+    Private Function ReportXlsTableRows(ByVal mdbtbl As DataTable, ByVal row As DataRow, ByVal Worksheet As XLSCreate.XLS_Create, ByVal tafter As Integer, ByVal TabCount As Integer) As Integer
         Try
             Dim rtf2 As DataRelation
             With Worksheet
@@ -766,13 +766,13 @@ Public Class frmConvert
                             End If
                         Next i
                         tafter = tafter + 1
-                        tafter = ReportHTMLTableRows(rtf2.ChildTable, row2, Worksheet, tafter, TabCount + 1)
+                        tafter = ReportXlsTableRows(rtf2.ChildTable, row2, Worksheet, tafter, TabCount + 1)
                     Next row2
                 Next rtf2
-                ReportHTMLTableRows = tafter
+                ReportXlsTableRows = tafter
             End With
         Catch ex As Exception
-            ReportHTMLTableRows = 0
+            ReportXlsTableRows = 0
             Exit Function
         End Try
     End Function
@@ -969,21 +969,21 @@ Public Class frmConvert
     End Sub
 
     ''' <summary>
-    ''' Appends descendant column names to row totalCols of strArr, starting at index tblCol,
+    ''' Appends descendant column names to row rootRow of strArr, starting at index tblCol,
     ''' depth-first in relation order. Returns the next free index, or 0 if an error occurs.
     ''' </summary>
-    Private Function FillChildCaptions(ByVal mdbtbl As DataTable, ByVal tblCol As Integer, ByVal totalCols As Integer) As Integer
+    Private Function FillChildCaptions(ByVal mdbtbl As DataTable, ByVal tblCol As Integer, ByVal rootRow As Integer) As Integer
         Try
             Dim col As DataColumn, tmpCount As Integer
             tmpCount = tblCol
             For Each rtf As DataRelation In mdbtbl.ChildRelations
                 For Each col In rtf.ChildTable.Columns
                     If UCase(col.ColumnName) <> "ROWID" Then
-                        strArr(totalCols, tmpCount) = col.ColumnName
+                        strArr(rootRow, tmpCount) = col.ColumnName
                         tmpCount = tmpCount + 1
                     End If
                 Next col
-                tmpCount = FillChildCaptions(rtf.ChildTable, tmpCount, totalCols)
+                tmpCount = FillChildCaptions(rtf.ChildTable, tmpCount, rootRow)
             Next rtf
             Return tmpCount
         Catch ex As Exception

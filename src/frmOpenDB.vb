@@ -29,7 +29,7 @@ Public Class frmOpenDB
     AddHandler ListBox1.SelectedIndexChanged, AddressOf ListBox1_SelectedIndexChanged
   End Sub
 
-  Private Sub btnClose_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnCancel.Click
+  Private Sub btnCancel_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnCancel.Click
     Me.Close()
   End Sub
 
@@ -39,10 +39,9 @@ Public Class frmOpenDB
   End Sub
 
   ''' <summary>
-  ''' Despite its name, this handler is attached only to rbOracle. Each KeyDown handler maps Enter,
-  ''' Escape and F1 to OK, Cancel and Help.
+  ''' Each KeyDown handler maps Enter, Escape and F1 to OK, Cancel and Help.
   ''' </summary>
-  Private Sub frmOpenDB_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles rbOracle.KeyDown
+  Private Sub rbOracle_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles rbOracle.KeyDown
     If e.KeyCode = Keys.Enter Then btnOk.PerformClick()
     If e.KeyCode = Keys.Escape Then btnCancel.PerformClick()
     If e.KeyCode = Keys.F1 Then btnHelp.PerformClick()
