@@ -51,13 +51,13 @@ Public Class DBTreeView
     ''' This records what the clipboard holds: 0 nothing, 1 a cell's text in xmlcellcopied, 2 a
     ''' row with its descendants in xmldscopied.
     ''' </summary>
-    Private xlmint As Integer = 0
+    Private clipboardKind As Integer = 0
     Private xmlcellcopied As String = ""
     Private xmldscopied As DataSet = Nothing
-    Private xmldscellint As Integer
+    Private lastMouseButton As Integer
     Private tmpstrFind As String = ""
     Private blnFound As Boolean = False
-    Private ms As Integer = 0
+    Private findIndex As Integer = 0
 
     Public Property DataSet() As DataSet
         Get
@@ -196,7 +196,7 @@ Public Class DBTreeView
             Dim dt As DataTable
             For Each dt In ds.Tables
                 ' Only tables with no parent relation hang off the root. Nested rows are added
-                ' under their parent row by AddRSal, so each row appears once.
+                ' under their parent row by AddChildRowNodes, so each row appears once.
                 If dt.ParentRelations.Count = 0 Then
                     AddSons(dt, DBtrVw.Nodes(0))
                 End If
@@ -261,7 +261,7 @@ Public Class DBTreeView
                     rowTreeNode.Nodes.Add(tmpTreeNode)
                 End If
             Next
-            AddRSal(dtable, drow, rowTreeNode)
+            AddChildRowNodes(dtable, drow, rowTreeNode)
             row += 1
         Next
     End Sub
@@ -270,7 +270,7 @@ Public Class DBTreeView
     ''' Does the same for child rows, recursing through every child relation. Field tags here
     ''' start with the relation's name rather than the table's.
     ''' </summary>
-    Private Sub AddRSal(ByVal dt As DataTable, ByVal dr As DataRow, ByVal trN As TreeNode)
+    Private Sub AddChildRowNodes(ByVal dt As DataTable, ByVal dr As DataRow, ByVal trN As TreeNode)
         Dim i As Integer
         Dim rowTreeNode As TreeNode
         Dim tmpTreeNode As TreeNode
@@ -303,7 +303,7 @@ Public Class DBTreeView
                             rowTreeNode.Nodes.Add(tmpTreeNode)
                         End If
                     Next
-                    AddRSal(relation.ChildTable, rson, rowTreeNode)
+                    AddChildRowNodes(relation.ChildTable, rson, rowTreeNode)
                 Next
             Next
         Catch excp As Exception
@@ -429,7 +429,7 @@ Public Class DBTreeView
                 If Mid(CType(currNode.Tag, String), 1, 7) = "^TABLE!" Then
                     intPosA = InStr(CType(currNode.Tag, String), "^ROW!")
                     If intPosA > 0 Then
-                        xlmint = 2
+                        clipboardKind = 2
                         sltbl = Mid(CType(currNode.Tag, String), 8, intPosA - 8)
                         dscln = CStr(CInt(Mid(CType(currNode.Tag, String), intPosA + 5)))
                         xmldscopied = New DataSet
@@ -448,11 +448,11 @@ Public Class DBTreeView
                         xmldscopied.Tables(sltbl).Rows.Add(drow2)
                         ' Descendants are copied after the row is added, since their tables
                         ' are linked to this table's copy.
-                        AddRSr(ds.Tables(sltbl), ds.Tables(sltbl).Rows(CInt(dscln)), newdt)
+                        CopyChildRows(ds.Tables(sltbl), ds.Tables(sltbl).Rows(CInt(dscln)), newdt)
                         xmldscopied.AcceptChanges()
                     End If
                 Else
-                    xlmint = 1
+                    clipboardKind = 1
                     xmlcellcopied = currNode.Text
                 End If
             Catch ex As Exception
@@ -463,7 +463,7 @@ Public Class DBTreeView
     ''' Recursively copies the children of dr into xmldscopied. Each child table and its
     ''' relation to dtC are added the first time that table is met.
     ''' </summary>
-    Private Sub AddRSr(ByVal dt As DataTable, ByVal dr As DataRow, ByVal dtC As DataTable)
+    Private Sub CopyChildRows(ByVal dt As DataTable, ByVal dr As DataRow, ByVal dtC As DataTable)
         Dim i As Integer
         Dim newdt As DataTable
 
@@ -489,7 +489,7 @@ Public Class DBTreeView
                         drow(i) = rsons(l)(i)
                     Next
                     xmldscopied.Tables(rsons(l).Table.TableName).Rows.Add(drow)
-                    AddRSr(rsons(l).Table, rsons(l), newdt)
+                    CopyChildRows(rsons(l).Table, rsons(l), newdt)
                 Next
             Next
         Catch e As Exception
@@ -513,7 +513,7 @@ Public Class DBTreeView
 
                 If Mid(CType(currNode.Tag, String), 1, 7) = "^TABLE!" Or currNode Is DBtrVw.Nodes(0) Then
                     intPosA = InStr(CType(currNode.Tag, String), "^ROW!")
-                    If intPosA > 0 And xlmint = 2 Then
+                    If intPosA > 0 And clipboardKind = 2 Then
                         sltbl = Mid(CType(currNode.Tag, String), 8, intPosA - 8)
                         slcln = Mid(CType(currNode.Tag, String), intPosA + 5)
                         sltblprnt = ""
@@ -530,8 +530,8 @@ Public Class DBTreeView
                                 End If
                             Catch e As Exception
                             End Try
-                            Dim newrow As New frmPasteMsg
-                            With newrow
+                            Dim dlg As New frmPasteMsg
+                            With dlg
                                 .Label1.Text = "Would you like to paste the copied row before selected row or after?"
                                 .Button1.Text = "Before"
                                 .Button2.Text = "After"
@@ -572,8 +572,8 @@ Public Class DBTreeView
                                 Exit Sub
                             End If
                             If slclnint > 0 Then
-                                Dim newrow As New frmPasteMsg
-                                With newrow
+                                Dim dlg As New frmPasteMsg
+                                With dlg
                                     .Label1.Text = "Would you like to paste the copied row on Top of all rows or on the Bottom?"
                                     .Button1.Text = "Top"
                                     .Button2.Text = "Bottom"
@@ -607,7 +607,7 @@ Public Class DBTreeView
                         ' InsertAt with a position equal to the row count appends the row.
                         ds.Tables(sltbl).Rows.InsertAt(drow, CInt(slcln))
                         ' Descendants of the copied row are added under the new row.
-                        AddRSp(xmldscopied.Tables(0), xmldscopied.Tables(0).Rows(0), drow)
+                        PasteChildRows(xmldscopied.Tables(0), xmldscopied.Tables(0).Rows(0), drow)
                         ds.AcceptChanges()
                         ' ds is replaced by a copy of itself. A DataSet obtained earlier
                         ' through the DataSet property no longer sees changes made after this
@@ -656,7 +656,7 @@ Public Class DBTreeView
     ''' missing in ds are cloned from the clipboard's schema. Each child's parent key comes from
     ''' drN, and its own _Id is one more than the largest in its table.
     ''' </summary>
-    Private Sub AddRSp(ByVal dt As DataTable, ByVal dr As DataRow, ByVal drN As DataRow)
+    Private Sub PasteChildRows(ByVal dt As DataTable, ByVal dr As DataRow, ByVal drN As DataRow)
         Dim i As Integer
         Dim newdt As DataTable
         Dim clonedt As DataTable
@@ -684,7 +684,7 @@ Public Class DBTreeView
                         End If
                     Next
                     ds.Tables(newdt.TableName).Rows.Add(drow)
-                    AddRSp(newdt, rsons(l), drow)
+                    PasteChildRows(newdt, rsons(l), drow)
                 Next
             Next
         Catch e As Exception
@@ -782,7 +782,7 @@ Public Class DBTreeView
         End Try
     End Function
     Private Sub DBtrVw_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles DBtrVw.MouseDown
-        xmldscellint = CType(e.Button, Integer)
+        lastMouseButton = CType(e.Button, Integer)
     End Sub
     Private Sub DBtrVw_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles DBtrVw.DoubleClick
         Try
@@ -929,7 +929,7 @@ Public Class DBTreeView
                     ElseIf itmName = "Find" Then
                         itm.Enabled = True
                     ElseIf itmName = "Find Next" Then
-                        itm.Enabled = strFind <> String.Empty
+                        itm.Enabled = funStrFind <> String.Empty
                     ElseIf itmName = "Replace" Then
                         itm.Enabled = True
                     ElseIf itmName = "Font" Then
@@ -982,8 +982,8 @@ Public Class DBTreeView
                         End If
                     Catch excp As Exception
                     End Try
-                    Dim newrow As New frmPasteMsg
-                    With newrow
+                    Dim dlg As New frmPasteMsg
+                    With dlg
                         .Text = "How to insert new Row?"
                         .Label1.Text = "Would you like to insert a new row before selected row or after?"
                         .Button1.Text = "Before"
@@ -1048,8 +1048,8 @@ Public Class DBTreeView
                     ' columns, hidden ones included.
                     NewColumnName = "Field" & CType(ds.Tables(sltbl).Columns.Count, String)
                     Dim defvalue As String = ""
-                    Dim newrow As New frmColumns
-                    With newrow
+                    Dim dlg As New frmColumns
+                    With dlg
                         .Label1.Text = "Please define new Field Properties"
                         .TextBox1.Text = NewColumnName
                         .txbxValue.Text = defvalue
@@ -1141,18 +1141,18 @@ Public Class DBTreeView
     End Sub
     Private Sub MenuEditFindNext_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuEditFindNext.Click
         Dim dtabl As DataTable
-        Dim sltblcount, sltblcolumncount, slclnN, nn As Integer
+        Dim sltblcount, sltblcolumncount, slclnN, replaceIndex As Integer
         Dim drow As DataRow
         Dim slnode As TreeNode
         Try
 
-            If strFind = String.Empty Then Exit Sub
+            If funStrFind = String.Empty Then Exit Sub
 
             ' The list of matches is rebuilt only when the search text changes. Entry 0 is a
             ' placeholder, and matches start at index 1.
-            If tmpstrFind <> strFind Then
+            If tmpstrFind <> funStrFind Then
                 blnFound = False
-                tmpstrFind = strFind
+                tmpstrFind = funStrFind
                 ReDim FindStrings(0)
                 For Each dtabl In ds.Tables
                     If dtabl.ParentRelations.Count = 0 Then
@@ -1160,7 +1160,7 @@ Public Class DBTreeView
                         For Each drow In dtabl.Rows
                             For sltblcolumncount = 0 To dtabl.Columns.Count - 1
                                 If Not drow.Table.Columns(sltblcolumncount).ColumnMapping = MappingType.Hidden Then
-                                    slclnN = IIf(blnMatchCase, InStr(drow(sltblcolumncount).ToString, strFind), InStr(LCase(drow(sltblcolumncount).ToString), LCase(strFind)))
+                                    slclnN = IIf(funMatchCase, InStr(drow(sltblcolumncount).ToString, funStrFind), InStr(LCase(drow(sltblcolumncount).ToString), LCase(funStrFind)))
                                     If slclnN > 0 Then
                                         blnFound = True
                                         ReDim Preserve FindStrings(FindStrings.GetUpperBound(0) + 1)
@@ -1176,67 +1176,67 @@ Public Class DBTreeView
                         Next
                     End If
                 Next
-                ' ms is the next entry to show. With fdborient set it starts at the last match
+                ' findIndex is the next entry to show. With funSearchUp set it starts at the last match
                 ' and counts down; otherwise it starts at 1 and counts up.
-                ms = IIf(fdborient, FindStrings.GetUpperBound(0), 1)
+                findIndex = IIf(funSearchUp, FindStrings.GetUpperBound(0), 1)
             End If
             If Not blnFound Then
                 MessageBox.Show("The specified text was not found", "Find", MessageBoxButtons.OK, MessageBoxIcon.Information)
             Else
                 ' Running past either end (0, or one past the last match) reports the end of
                 ' the document and starts over from the first entry for that direction.
-                If ms = IIf(fdborient, 0, FindStrings.GetUpperBound(0) + 1) Then
-                    MessageBox.Show("The document has been searched up to " + IIf(fdborient, "top", "bottom"), "Find", MessageBoxButtons.OK, MessageBoxIcon.Information)
-                    ms = IIf(fdborient, FindStrings.GetUpperBound(0), 1)
+                If findIndex = IIf(funSearchUp, 0, FindStrings.GetUpperBound(0) + 1) Then
+                    MessageBox.Show("The document has been searched up to " + IIf(funSearchUp, "top", "bottom"), "Find", MessageBoxButtons.OK, MessageBoxIcon.Information)
+                    findIndex = IIf(funSearchUp, FindStrings.GetUpperBound(0), 1)
                 Else
                     slnode = DBtrVw.Nodes(0)
-                    Dim sltblcell, slcell, sltblcellcolumn As Integer
+                    Dim intPosA, slcell, sltblcellcolumn As Integer
                     Dim sltblname As String
                     Try
 
                         Do While True
                             ' The visible nodes are walked from the root until one carries the
-                            ' tag in FindStrings(ms). This needs the fully expanded tree that
+                            ' tag in FindStrings(findIndex). This needs the fully expanded tree that
                             ' Initialize leaves.
-                            If IIf(blnMatchCase, slnode.Tag = FindStrings(ms), LCase(slnode.Tag) = LCase(FindStrings(ms))) Then
-                                If intCheckCase = 1 Then ' Replace
-                                    slnode.Text = Replace(slnode.Text, strFind, strReplace, , , IIf(blnMatchCase, CompareMethod.Binary, CompareMethod.Text))
-                                    sltblcell = InStr(CType(slnode.Tag, String), "^A!")
-                                    Dim stblcellcolumn As Integer = InStr(CType(slnode.Tag, String), "^B!")
+                            If IIf(funMatchCase, slnode.Tag = FindStrings(findIndex), LCase(slnode.Tag) = LCase(FindStrings(findIndex))) Then
+                                If funSearchFor = 1 Then ' Replace
+                                    slnode.Text = Replace(slnode.Text, funStrFind, funStrReplace, , , IIf(funMatchCase, CompareMethod.Binary, CompareMethod.Text))
+                                    intPosA = InStr(CType(slnode.Tag, String), "^A!")
+                                    Dim intPosB As Integer = InStr(CType(slnode.Tag, String), "^B!")
                                     Dim intPosC As Integer = InStr(CType(slnode.Tag, String), "^C!")
                                     Dim intPosD As Integer = InStr(CType(slnode.Tag, String), "^D!")
-                                    sltblname = Mid(CType(slnode.Tag, String), sltblcell + 3, stblcellcolumn - sltblcell - 3)
-                                    slcell = CInt(Mid(CType(slnode.Tag, String), stblcellcolumn + 3, intPosC - stblcellcolumn - 3))
+                                    sltblname = Mid(CType(slnode.Tag, String), intPosA + 3, intPosB - intPosA - 3)
+                                    slcell = CInt(Mid(CType(slnode.Tag, String), intPosB + 3, intPosC - intPosB - 3))
                                     sltblcellcolumn = CInt(Mid(CType(slnode.Tag, String), intPosC + 3, intPosD - intPosC - 3))
                                     ds.Tables(sltblname).Rows(slcell)(sltblcellcolumn) = slnode.Text
                                     ds.AcceptChanges()
                                     Modified = True
                                     ChangesMade = True
-                                ElseIf intCheckCase = 2 Then ' Replace all
-                                    nn = 1
+                                ElseIf funSearchFor = 2 Then ' Replace all
+                                    replaceIndex = 1
                                     ' Replace all walks the whole tree once, taking
                                     ' FindStrings in order from 1. That works because the list
                                     ' and the tree are both built depth-first in the same
                                     ' table, row and column order.
                                     slnode = DBtrVw.Nodes(0)
                                     Do While True
-                                        If IIf(blnMatchCase, slnode.Tag = FindStrings(nn), LCase(slnode.Tag) = LCase(FindStrings(nn))) Then
-                                            slnode.Text = Replace(slnode.Text, strFind, strReplace, , , IIf(blnMatchCase, CompareMethod.Binary, CompareMethod.Text))
-                                            sltblcell = InStr(CType(slnode.Tag, String), "^A!")
-                                            Dim stblcellcolumn As Integer = InStr(CType(slnode.Tag, String), "^B!")
+                                        If IIf(funMatchCase, slnode.Tag = FindStrings(replaceIndex), LCase(slnode.Tag) = LCase(FindStrings(replaceIndex))) Then
+                                            slnode.Text = Replace(slnode.Text, funStrFind, funStrReplace, , , IIf(funMatchCase, CompareMethod.Binary, CompareMethod.Text))
+                                            intPosA = InStr(CType(slnode.Tag, String), "^A!")
+                                            Dim intPosB As Integer = InStr(CType(slnode.Tag, String), "^B!")
                                             Dim intPosC As Integer = InStr(CType(slnode.Tag, String), "^C!")
                                             Dim intPosD As Integer = InStr(CType(slnode.Tag, String), "^D!")
-                                            sltblname = Mid(CType(slnode.Tag, String), sltblcell + 3, stblcellcolumn - sltblcell - 3)
-                                            slcell = CInt(Mid(CType(slnode.Tag, String), stblcellcolumn + 3, intPosC - stblcellcolumn - 3))
+                                            sltblname = Mid(CType(slnode.Tag, String), intPosA + 3, intPosB - intPosA - 3)
+                                            slcell = CInt(Mid(CType(slnode.Tag, String), intPosB + 3, intPosC - intPosB - 3))
                                             sltblcellcolumn = CInt(Mid(CType(slnode.Tag, String), intPosC + 3, intPosD - intPosC - 3))
                                             ds.Tables(sltblname).Rows(slcell)(sltblcellcolumn) = slnode.Text
                                             ds.AcceptChanges()
-                                            nn = nn + 1
+                                            replaceIndex = replaceIndex + 1
                                         End If
                                         ' The walk stops once the last entry has been
                                         ' replaced. A tag missing from the tree ends the walk
                                         ' through the exception below.
-                                        If nn = FindStrings.GetUpperBound(0) + 1 Then Exit Do
+                                        If replaceIndex = FindStrings.GetUpperBound(0) + 1 Then Exit Do
                                         slnode = slnode.NextVisibleNode
                                     Loop
                                     Modified = True
@@ -1244,10 +1244,10 @@ Public Class DBTreeView
                                 End If
                                 DBtrVw.SelectedNode = slnode
 
-                                If fdborient Then
-                                    ms = ms - 1
+                                If funSearchUp Then
+                                    findIndex = findIndex - 1
                                 Else
-                                    ms = ms + 1
+                                    findIndex = findIndex + 1
                                 End If
                                 Exit Do
                             Else
@@ -1257,14 +1257,14 @@ Public Class DBTreeView
                     Catch excp As Exception
                     End Try
 
-                    If blRplcAll Then
+                    If funShowFindDlg Then
                         Dim frmCFd As New frmFind
-                        frmCFd.Text = IIf(intCheckCase = 0, "Find", "Replace")
+                        frmCFd.Text = IIf(funSearchFor = 0, "Find", "Replace")
                         frmCFd.ShowDialog()
                         frmCFd.Dispose()
                         If frmCFd.Result Then MenuEditFindNext.PerformClick()
                     End If
-                    blRplcAll = False
+                    funShowFindDlg = False
                 End If
             End If
         Catch ev As Exception
@@ -1274,7 +1274,7 @@ Public Class DBTreeView
 
     ''' <summary>
     ''' Adds a FindStrings entry for each visible field of dr's descendants that contains
-    ''' strFind. It uses the same tag format as AddRSal, so positions are counted in the whole
+    ''' funStrFind. It uses the same tag format as AddChildRowNodes, so positions are counted in the whole
     ''' child table.
     ''' </summary>
     Private Sub SearchFind(ByVal dt As DataTable, ByVal dr As DataRow)
@@ -1298,7 +1298,7 @@ Public Class DBTreeView
                     Next
                     For i = 0 To rson.ItemArray.Length - 1
                         If Not rson.Table.Columns(i).ColumnMapping = MappingType.Hidden Then
-                            intPosO = IIf(blnMatchCase, InStr(rson(i).ToString, strFind), InStr(LCase(rson(i).ToString), LCase(strFind)))
+                            intPosO = IIf(funMatchCase, InStr(rson(i).ToString, funStrFind), InStr(LCase(rson(i).ToString), LCase(funStrFind)))
                             If intPosO > 0 Then
                                 blnFound = True
                                 ReDim Preserve FindStrings(FindStrings.GetUpperBound(0) + 1)
@@ -1334,18 +1334,18 @@ Public Class DBTreeView
     ''' and has no ^ROW!, so the root never accepts a paste.
     ''' </summary>
     Public Function CanPaste(ByVal currNode As TreeNode) As Boolean
-        If xlmint = 0 Then
+        If clipboardKind = 0 Then
             Return False
         ElseIf (Mid(CType(currNode.Tag, String), 1, 7) = "^TABLE!") Or (currNode.Tag = "") Then
             Dim intPosA As Integer
             intPosA = InStr(CType(currNode.Tag, String), "^ROW!")
             If intPosA > 0 Then
-                Return xlmint = 2
+                Return clipboardKind = 2
             Else
                 Return False
             End If
         Else
-            Return xlmint = 1 And Not xmlcellcopied = ""
+            Return clipboardKind = 1 And Not xmlcellcopied = ""
         End If
     End Function
 #End Region

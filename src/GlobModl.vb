@@ -28,6 +28,7 @@ Public Module GlobModl
     Public funSearchUp As Boolean
     ''' <summary>0 Find, 1 Replace, 2 Replace All.</summary>
     Public funSearchFor As Integer
+    ''' <summary>Set by the dialog's buttons: the tree reopens the dialog after its search.</summary>
     Public funShowFindDlg As Boolean
     Public funDraggedTop As Integer
     Public funDraggedLeft As Integer
@@ -49,40 +50,6 @@ Public Module GlobModl
         Return dlg.Font
     End Function
 
-    ' The tree's names for the Find and Replace dialog's values (blRplcAll: reopen the dialog after a search).
-    Public ReadOnly Property strFind() As String
-        Get
-            Return funStrFind
-        End Get
-    End Property
-    Public ReadOnly Property strReplace() As String
-        Get
-            Return funStrReplace
-        End Get
-    End Property
-    Public ReadOnly Property blnMatchCase() As Boolean
-        Get
-            Return funMatchCase
-        End Get
-    End Property
-    Public ReadOnly Property fdborient() As Boolean
-        Get
-            Return funSearchUp
-        End Get
-    End Property
-    Public ReadOnly Property intCheckCase() As Integer
-        Get
-            Return funSearchFor
-        End Get
-    End Property
-    Public Property blRplcAll() As Boolean
-        Get
-            Return funShowFindDlg
-        End Get
-        Set(ByVal Value As Boolean)
-            funShowFindDlg = Value
-        End Set
-    End Property
     ' Options (frmOptions), kept in the settings as "Dranelix", "Options".
     ''' <summary>Validation error messages of the date/time and numeric editors are shown.</summary>
     Public AReportErrors As Boolean = True
