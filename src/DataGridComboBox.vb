@@ -91,10 +91,10 @@ Public Class DataGridComboBox
     Private BorderStyle1 As BorderStyle
 
 
-    Private SaveLengthValue As udtComboBoxPart
+    Private RowIndex As udtComboBoxPart
 
 
-    Private NewLengthValue As Boolean
+    Private MatchFound As Boolean
 
     Private g_DataGrid As DataGrid
     Private ds As DataSet
@@ -158,34 +158,34 @@ Public Class DataGridComboBox
                 sellength = .SelectionStart
                 ' With the caret at 0 there is no prefix, and sellength - 1 below would be -1.
                 If sellength = 0 Then Exit Sub
-                NewLengthValue = False
+                MatchFound = False
                 ' The loop counter is the Integer field of a structure. The first matching row
                 ' wins, so row order decides which completion appears.
-                For SaveLengthValue.Text = 0 To p_DataTable.Rows.Count - 1
+                For RowIndex.Text = 0 To p_DataTable.Rows.Count - 1
                     If CaseSensitiveSearch = True Then
-                        If StrComp(Mid(p_DataTable.Rows(SaveLengthValue.Text).Item(.DisplayMember).ToString, 1, sellength), _
+                        If StrComp(Mid(p_DataTable.Rows(RowIndex.Text).Item(.DisplayMember).ToString, 1, sellength), _
                            Mid(typedtext.Text, 1, sellength), CompareMethod.Binary) = 0 Then
                             ' Setting Text raises TextChanged again, and that run repeats the
                             ' prefix search with the same caret position.
-                            .Text = p_DataTable.Rows(SaveLengthValue.Text).Item(.DisplayMember).ToString
+                            .Text = p_DataTable.Rows(RowIndex.Text).Item(.DisplayMember).ToString
                             ' Keeping the caret after the typed prefix means the next key extends
                             ' the prefix and does not append to the completed text.
                             .SelectionStart = sellength
-                            NewLengthValue = True
+                            MatchFound = True
                             Exit For
                         End If
                     Else
-                        If StrComp(UCase(Mid(p_DataTable.Rows(SaveLengthValue.Text).Item(.DisplayMember).ToString, 1, sellength)), _
+                        If StrComp(UCase(Mid(p_DataTable.Rows(RowIndex.Text).Item(.DisplayMember).ToString, 1, sellength)), _
                            UCase(Mid(typedtext.Text, 1, sellength)), CompareMethod.Binary) = 0 Then
-                            .Text = p_DataTable.Rows(SaveLengthValue.Text).Item(.DisplayMember).ToString
+                            .Text = p_DataTable.Rows(RowIndex.Text).Item(.DisplayMember).ToString
                             .SelectionStart = sellength
-                            NewLengthValue = True
+                            MatchFound = True
                             Exit For
 
                         End If
                     End If
                 Next
-                If NewLengthValue = False Then
+                If MatchFound = False Then
                     ' No list entry starts with the typed prefix, so the character just typed (the
                     ' one before the caret) is removed. Example: "Anx" with the caret at 3 becomes
                     ' "An" with the caret at 2. Only prefixes of list entries can be typed.

@@ -420,12 +420,12 @@ Public Class DateTimeTextBox
                             End If
                         End If
                         ToolTip1.SetToolTip(Me, "")
-                        Dim UpCase As String
+                        Dim SegmentText As String
                         ' Entered when the segment already holds one digit, or when a first hour
                         ' digit above 2 cannot start a two-digit hour. Smaller first digits fall
                         ' through and are inserted by the base control.
                         If SplitterSeparator.Text = 2 Or CInt(e.KeyChar.ToString) > 2 And SplitterPosisition.Text = 0 Then
-                            UpCase = IIf(LastDotPos = -1, e.KeyChar.ToString, Me.Text.Substring(LastDotPos + 1) & e.KeyChar.ToString)
+                            SegmentText = IIf(LastDotPos = -1, e.KeyChar.ToString, Me.Text.Substring(LastDotPos + 1) & e.KeyChar.ToString)
                             If SplitterPosisition.Text < 2 Then
                                 If Me.SelectionStart = Lenght Then
                                     ' An empty segment gets a leading zero, so 7 typed at the
@@ -466,7 +466,7 @@ Public Class DateTimeTextBox
                                         ' the minute with a leading zero and the second starts the
                                         ' seconds. In the HH:MM:SS stencils "12:61" becomes
                                         ' "12:06:1".
-                                        If CInt(UpCase) > 59 Then
+                                        If CInt(SegmentText) > 59 Then
                                             Dim tmp As structButton = MakeTextClone(Me.Text.Insert(3, "0"))
                                             If _Stencil = Stencils.HHMMSS24 Or _Stencil = Stencils.HHMMSS12 Then
                                                 Me.Text = tmp.Text.Insert(5, _DelimiterChar)
@@ -595,9 +595,9 @@ Public Class DateTimeTextBox
                             End If
                         End If
                         ToolTip1.SetToolTip(Me, "")
-                        Dim UpCase As String
+                        Dim SegmentText As String
                         If (SplitterSeparator.Text = 2 Or CInt(e.KeyChar.ToString) > 1) And (SplitterPosisition.Text = 1 Or SplitterPosisition.Text = 2) Then
-                            UpCase = IIf(LastDotPos = -1, e.KeyChar.ToString, Me.Text.Substring(LastDotPos + 1) & e.KeyChar.ToString)
+                            SegmentText = IIf(LastDotPos = -1, e.KeyChar.ToString, Me.Text.Substring(LastDotPos + 1) & e.KeyChar.ToString)
                             ' "2024" plus 7 becomes "2024/07" here and "2024/07/" below.
                             If (SplitterSeparator.Text = 1 Or SplitterSeparator.Text = 5) And SplitterPosisition.Text < 2 Then
                                 Me.AppendText("0") : Me.AppendText(e.KeyChar.ToString)
@@ -608,9 +608,9 @@ Public Class DateTimeTextBox
                                 ' A month pair over 12 is split into month and day. "2024/15"
                                 ' becomes "2024/01/05", while "2024/13" becomes "2024/01/3" since
                                 ' 3 can still start a day.
-                                If CInt(UpCase) > 12 Then
+                                If CInt(SegmentText) > 12 Then
                                     Dim tmp As structButton = MakeTextClone(Me.Text.Insert(5, "0"))
-                                    If CInt(UpCase.Substring(1, 1)) > 3 Then
+                                    If CInt(SegmentText.Substring(1, 1)) > 3 Then
                                         Me.Text = tmp.Text.Insert(7, _DelimiterChar & "0") : SplitterPosisition.Text += 1 : Me.AppendText("")
                                     Else
                                         Me.Text = tmp.Text.Insert(7, _DelimiterChar) : SplitterPosisition.Text += 1 : Me.AppendText("")
@@ -623,13 +623,13 @@ Public Class DateTimeTextBox
                                 If SplitterPosisition.Text = 2 Then
                                     ' A first day digit above 3 gets a leading zero: "2024/07/"
                                     ' plus 5 gives "2024/07/05".
-                                    If CInt(Mid(UpCase, 1, 1)) > 3 Then
+                                    If CInt(Mid(SegmentText, 1, 1)) > 3 Then
                                         Dim tmp As structButton = MakeTextClone(Me.Text.Insert(8, "0")) : Me.Text = tmp.Text.Insert(8, "") : SplitterPosisition.Text += 1
                                     End If
                                     ' The year is passed as -1, so a February day is judged by the
                                     ' current year's leap status. An invalid day only shows a hint
                                     ' and stays in the text.
-                                    If Not ValidMonthDay(CInt(Replace(Me.Text.Substring(5, 2), _DelimiterChar, "", 1)), CInt(UpCase), -1) Then
+                                    If Not ValidMonthDay(CInt(Replace(Me.Text.Substring(5, 2), _DelimiterChar, "", 1)), CInt(SegmentText), -1) Then
                                         ToolTip1Show(IIf(ErrMessageRightDay = "", "Make sure this month has that day", ErrMessageRightDay))
                                     Else
                                         If SplitterSeparator.Text = 2 Then
@@ -723,12 +723,12 @@ Public Class DateTimeTextBox
                             End If
                         End If
                         ToolTip1.SetToolTip(Me, "")
-                        Dim UpCase As String
+                        Dim SegmentText As String
                         ' And binds tighter than Or, so the DD-first stencils reach this branch
                         ' only when the segment already holds one digit.
                         If SplitterSeparator.Text = 2 Or CInt(e.KeyChar.ToString) > 1 And SplitterPosisition.Text = 0 _
                         And (_Stencil = Stencils.MMDDYY Or _Stencil = Stencils.MMDDYYYY) Then
-                            UpCase = IIf(LastDotPos = -1, e.KeyChar.ToString, Me.Text.Substring(LastDotPos + 1) & e.KeyChar.ToString)
+                            SegmentText = IIf(LastDotPos = -1, e.KeyChar.ToString, Me.Text.Substring(LastDotPos + 1) & e.KeyChar.ToString)
                             If SplitterPosisition.Text < 2 Then
                                 If SplitterSeparator.Text = 1 Then Me.AppendText("0")
                                 Me.AppendText(e.KeyChar.ToString)
@@ -769,7 +769,7 @@ Public Class DateTimeTextBox
                                             ' The day is checked against the typed month with no
                                             ' year, so February uses the current year. An invalid
                                             ' day keeps its digits and gets no delimiter.
-                                            If Not ValidMonthDay(CInt(Me.Text.Substring(0, LastDotPos)), CInt(UpCase)) Then
+                                            If Not ValidMonthDay(CInt(Me.Text.Substring(0, LastDotPos)), CInt(SegmentText)) Then
                                                 ToolTip1Show(IIf(ErrMessageRightDay = "", "Make sure this month has that day", ErrMessageRightDay))
                                             Else
                                                 Me.AppendText(_DelimiterChar) : SplitterPosisition.Text += 1
@@ -777,11 +777,11 @@ Public Class DateTimeTextBox
                                         ElseIf _Stencil = Stencils.DDMMYY Or _Stencil = Stencils.DDMMYYYY Then
                                             ' A month pair over 12 is split into month and year:
                                             ' "03/15" becomes "03/01/5".
-                                            If CInt(UpCase) > 12 Then
+                                            If CInt(SegmentText) > 12 Then
                                                 Dim tmp As structButton = MakeTextClone(Me.Text.Insert(3, "0"))
                                                 Me.Text = tmp.Text.Insert(5, _DelimiterChar) : Me.AppendText("") : SplitterPosisition.Text += 1
                                             Else
-                                                If Not ValidMonthDay(CInt(UpCase), CInt(Me.Text.Substring(0, LastDotPos))) Then
+                                                If Not ValidMonthDay(CInt(SegmentText), CInt(Me.Text.Substring(0, LastDotPos))) Then
                                                     ToolTip1Show(IIf(ErrMessageRightDay = "", "Make sure this month has that day", ErrMessageRightDay))
                                                 Else
                                                     Me.AppendText(_DelimiterChar) : SplitterPosisition.Text += 1
