@@ -3,7 +3,7 @@ Public Class frmRelations
     Private frmBackgrnd As New BackGroundForm
     Public tvwData As System.Windows.Forms.TreeView
     Public Target As Boolean = False
-    Private curDBDir As String
+    Private strConnect As String
     Private FormChg As Boolean = False
     Private FormSmall As Boolean = False
     Private FrmLeft As Integer
@@ -36,11 +36,11 @@ Public Class frmRelations
     ''' each with its constraints loaded, in front of the background that draws the links.
     ''' </summary>
     Private Sub frmRelations_Load(ByVal sender As Object, ByVal e As System.EventArgs)
-        curDBDir = GlobModl.strConnect
+        strConnect = GlobModl.strConnect
         Dim dstbl As New DataTable
         Dim conn As OleDb.OleDbConnection
         Try
-            conn = New OleDb.OleDbConnection(curDBDir)
+            conn = New OleDb.OleDbConnection(strConnect)
             conn.Open()
             Dim cmd As New OleDb.OleDbCommand("select table_name from all_tables where owner=? order by table_name", conn)
             cmd.CommandType = CommandType.Text
@@ -203,7 +203,7 @@ Public Class frmRelations
 						' Mid is 1-based, so this drops the tag's first 7 characters and keeps the
 						' table name.
 						curTabName = Mid(curTv.Nodes(0).Nodes(0).Tag, 8)
-						conn = New OleDb.OleDbConnection(curDBDir)
+						conn = New OleDb.OleDbConnection(strConnect)
 						conn.Open()
 						dadpr = New OleDb.OleDbDataAdapter()
 						With dadpr
@@ -265,7 +265,7 @@ Public Class frmRelations
 				Try
 					If curTv.Nodes(0).Nodes(2).Nodes.Count = 0 Then
 						curTabName = Mid(curTv.Nodes(0).Nodes(2).Tag, 9)
-						conn = New OleDb.OleDbConnection(curDBDir)
+						conn = New OleDb.OleDbConnection(strConnect)
 						conn.Open()
 						With dadpr
 							Dim sqlCmd As String
@@ -350,7 +350,7 @@ Public Class frmRelations
 				Try
 					If curTv.Nodes(0).Nodes(3).Nodes.Count = 0 Then
 						curTabName = Mid(curTv.Nodes(0).Nodes(3).Tag, 12)
-						conn = New OleDb.OleDbConnection(curDBDir)
+						conn = New OleDb.OleDbConnection(strConnect)
 						conn.Open()
 						dadpr = New OleDb.OleDbDataAdapter()
 						With dadpr
@@ -406,7 +406,7 @@ Public Class frmRelations
 			If tv.Nodes(0).Nodes(1).Nodes.Count > 0 Then tv.Nodes(0).Nodes(1).Nodes.Clear()
 			' Drops the tag's first 12 characters.
 			curTabName = Mid(tv.Nodes(0).Nodes(1).Tag, 13)
-			conn = New OleDb.OleDbConnection(curDBDir)
+			conn = New OleDb.OleDbConnection(strConnect)
 			conn.Open()
 			Dim oldConstr As String
 

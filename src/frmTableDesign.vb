@@ -332,16 +332,16 @@ Public Class frmTableDesign
                     ' here, before any drop or modify below.
                     If Row("FieldInitName").ToString = String.Empty Then
 
-                        Dim bTxt As Boolean = frmMain.XlsColDataType(Row("FieldType").ToString) = 3
+                        Dim bNum As Boolean = frmMain.XlsColDataType(Row("FieldType").ToString) = 3
                         sSQL = "Alter Table " & TableName & " Add (" & Row("FieldName").ToString & " " & Row("FieldType").ToString
                         If Not (Row("FieldLength").ToString = String.Empty) Or Not (Row("FieldPrecision").ToString = String.Empty) Then
                             ' When XlsColDataType returns 3, the size is written as precision with
                             ' an optional scale, so precision 10 and scale 2 give "(10,2)", and
                             ' the default is left unquoted. For any other result the length is
                             ' written, as in "(10)", and the default is put in single quotes.
-                            sSQL += "(" & IIf(bTxt, Row("FieldPrecision").ToString & IIf(Not (Row("FieldScale").ToString = String.Empty), "," & Row("FieldScale").ToString, ""), Row("FieldLength").ToString) & ")"
+                            sSQL += "(" & IIf(bNum, Row("FieldPrecision").ToString & IIf(Not (Row("FieldScale").ToString = String.Empty), "," & Row("FieldScale").ToString, ""), Row("FieldLength").ToString) & ")"
                         End If
-                        sSQL += IIf(Row("FieldNullable") = 0, " Not Null", "") & IIf(Row("FieldDefault").ToString = String.Empty, "", " Default " & IIf(bTxt, "", "'") & Row("FieldDefault").ToString.Replace("'", "''") & IIf(bTxt, "", "'")) & ")"
+                        sSQL += IIf(Row("FieldNullable") = 0, " Not Null", "") & IIf(Row("FieldDefault").ToString = String.Empty, "", " Default " & IIf(bNum, "", "'") & Row("FieldDefault").ToString.Replace("'", "''") & IIf(bNum, "", "'")) & ")"
 
                         Dim oraCmdCreate As New OleDbCommand(sSQL, oraCn)
                         oraCmdCreate.ExecuteNonQuery()
@@ -358,8 +358,8 @@ Public Class frmTableDesign
                     ' Each loaded column is found in the grid by its original name. No match means
                     ' the row was deleted from the grid, so the column is dropped. A match is
                     ' compared field by field to find what changed.
-                    Dim headFieldArray As DataRow() = dtDesBody.Select("FieldInitName='" & Row("FieldInitName").ToString & "'")
-                    If headFieldArray.Length = 0 Then
+                    Dim bodyFieldArray As DataRow() = dtDesBody.Select("FieldInitName='" & Row("FieldInitName").ToString & "'")
+                    If bodyFieldArray.Length = 0 Then
                         sSQL = "Alter Table " & TableName & " drop column " & Row("FieldInitName").ToString
                         Dim oraCmdCreate As New OleDbCommand(sSQL, oraCn)
                         oraCmdCreate.ExecuteNonQuery()
@@ -374,19 +374,19 @@ Public Class frmTableDesign
                         ' in Load: FieldName, FieldType, FieldLength, FieldPrecision, FieldScale,
                         ' FieldNullable, FieldDefault. Adding or moving a column before
                         ' FieldDefault shifts these indexes.
-                        If Not (Row(1).ToString = headFieldArray(0).Item("FieldName").ToString) Or _
-                           Not (Row(2).ToString = headFieldArray(0).Item("FieldType").ToString) Or _
-                           Not (Row(3).ToString = headFieldArray(0).Item("FieldLength").ToString) Or _
-                           Not (Row(4).ToString = headFieldArray(0).Item("FieldPrecision").ToString) Or _
-                           Not (Row(5).ToString = headFieldArray(0).Item("FieldScale").ToString) Or _
-                           Not (Row(6).ToString = headFieldArray(0).Item("FieldNullable").ToString) Or _
-                           Not (Row(7).ToString = headFieldArray(0).Item("FieldDefault").ToString) Then
+                        If Not (Row(1).ToString = bodyFieldArray(0).Item("FieldName").ToString) Or _
+                           Not (Row(2).ToString = bodyFieldArray(0).Item("FieldType").ToString) Or _
+                           Not (Row(3).ToString = bodyFieldArray(0).Item("FieldLength").ToString) Or _
+                           Not (Row(4).ToString = bodyFieldArray(0).Item("FieldPrecision").ToString) Or _
+                           Not (Row(5).ToString = bodyFieldArray(0).Item("FieldScale").ToString) Or _
+                           Not (Row(6).ToString = bodyFieldArray(0).Item("FieldNullable").ToString) Or _
+                           Not (Row(7).ToString = bodyFieldArray(0).Item("FieldDefault").ToString) Then
                             ' Each changed attribute is sent as its own Modify statement, and each
                             ' is committed before the next one is tried. They name the column as
                             ' loaded, since a rename is carried out only after them.
-                            Dim finalSQL As String = "Alter Table " & TableName & " Modify (" & Row("FieldName").ToString & " "
-                            If Not (Row(7).ToString = headFieldArray(0).Item("FieldDefault").ToString) Then
-                                sSQL = finalSQL & " Default " & IIf(headFieldArray(0).Item("FieldDefault").ToString = String.Empty, "Null", IIf(frmMain.XlsColDataType(headFieldArray(0).Item("FieldType").ToString) = 3, "", "'") & headFieldArray(0).Item("FieldDefault").ToString.Replace("'", "''") & IIf(frmMain.XlsColDataType(headFieldArray(0).Item("FieldType").ToString) = 3, "", "'")) & ")"
+                            Dim modifySQL As String = "Alter Table " & TableName & " Modify (" & Row("FieldName").ToString & " "
+                            If Not (Row(7).ToString = bodyFieldArray(0).Item("FieldDefault").ToString) Then
+                                sSQL = modifySQL & " Default " & IIf(bodyFieldArray(0).Item("FieldDefault").ToString = String.Empty, "Null", IIf(frmMain.XlsColDataType(bodyFieldArray(0).Item("FieldType").ToString) = 3, "", "'") & bodyFieldArray(0).Item("FieldDefault").ToString.Replace("'", "''") & IIf(frmMain.XlsColDataType(bodyFieldArray(0).Item("FieldType").ToString) = 3, "", "'")) & ")"
 
                                 Dim oraCmdCreate As New OleDbCommand(sSQL, oraCn)
                                 oraCmdCreate.ExecuteNonQuery()
@@ -398,9 +398,9 @@ Public Class frmTableDesign
                                 Updated = True
                             End If
 
-                            If Not (Row(6).ToString = headFieldArray(0).Item("FieldNullable").ToString) Then
+                            If Not (Row(6).ToString = bodyFieldArray(0).Item("FieldNullable").ToString) Then
                                 ' Sends "Not Null" when the new value is 0 and "Null" otherwise.
-                                sSQL = finalSQL & IIf(headFieldArray(0).Item("FieldNullable") = 0, " Not", "") & " Null)"
+                                sSQL = modifySQL & IIf(bodyFieldArray(0).Item("FieldNullable") = 0, " Not", "") & " Null)"
 
                                 Dim oraCmdCreate As New OleDbCommand(sSQL, oraCn)
                                 oraCmdCreate.ExecuteNonQuery()
@@ -412,15 +412,15 @@ Public Class frmTableDesign
                                 Updated = True
                             End If
 
-                            If Not (Row(2).ToString = headFieldArray(0).Item("FieldType").ToString) Or _
-                             Not (Row(3).ToString = headFieldArray(0).Item("FieldLength").ToString) Or _
-                             Not (Row(4).ToString = headFieldArray(0).Item("FieldPrecision").ToString) Or _
-                             Not (Row(5).ToString = headFieldArray(0).Item("FieldScale").ToString) Then
-                                sSQL = finalSQL & headFieldArray(0).Item("FieldType").ToString
+                            If Not (Row(2).ToString = bodyFieldArray(0).Item("FieldType").ToString) Or _
+                             Not (Row(3).ToString = bodyFieldArray(0).Item("FieldLength").ToString) Or _
+                             Not (Row(4).ToString = bodyFieldArray(0).Item("FieldPrecision").ToString) Or _
+                             Not (Row(5).ToString = bodyFieldArray(0).Item("FieldScale").ToString) Then
+                                sSQL = modifySQL & bodyFieldArray(0).Item("FieldType").ToString
 
-                                Dim bTxt As Boolean = frmMain.XlsColDataType(headFieldArray(0).Item("FieldType").ToString) = 3
-                                If Not (headFieldArray(0).Item("FieldLength").ToString = String.Empty) Or Not (headFieldArray(0).Item("FieldPrecision").ToString = String.Empty) Then
-                                    sSQL += "(" & IIf(bTxt, headFieldArray(0).Item("FieldPrecision").ToString & IIf(Not (headFieldArray(0).Item("FieldScale").ToString = String.Empty), "," & headFieldArray(0).Item("FieldScale").ToString, ""), headFieldArray(0).Item("FieldLength").ToString) & ")"
+                                Dim bNum As Boolean = frmMain.XlsColDataType(bodyFieldArray(0).Item("FieldType").ToString) = 3
+                                If Not (bodyFieldArray(0).Item("FieldLength").ToString = String.Empty) Or Not (bodyFieldArray(0).Item("FieldPrecision").ToString = String.Empty) Then
+                                    sSQL += "(" & IIf(bNum, bodyFieldArray(0).Item("FieldPrecision").ToString & IIf(Not (bodyFieldArray(0).Item("FieldScale").ToString = String.Empty), "," & bodyFieldArray(0).Item("FieldScale").ToString, ""), bodyFieldArray(0).Item("FieldLength").ToString) & ")"
                                 End If
                                 sSQL += ")"
 
@@ -440,14 +440,14 @@ Public Class frmTableDesign
                             ' is then dropped.
                             ' Row("FieldName") here is still the loaded name, because dtDesHeader
                             ' is not bound to the grid and CheckTable only rewrites dtDesBody.
-                            If Not (Row(1).ToString = headFieldArray(0).Item("FieldName").ToString) Then
+                            If Not (Row(1).ToString = bodyFieldArray(0).Item("FieldName").ToString) Then
 
-                                sSQL = "Alter Table " & TableName & " Add " & headFieldArray(0).Item("FieldName").ToString & " " & headFieldArray(0).Item("FieldType").ToString
-                                Dim bTxt As Boolean = frmMain.XlsColDataType(headFieldArray(0).Item("FieldType").ToString) = 3
-                                If Not (headFieldArray(0).Item("FieldLength").ToString = String.Empty) Or Not (headFieldArray(0).Item("FieldPrecision").ToString = String.Empty) Then
-                                    sSQL += "(" & IIf(bTxt, headFieldArray(0).Item("FieldPrecision").ToString & IIf(Not (headFieldArray(0).Item("FieldScale").ToString = String.Empty), "," & headFieldArray(0).Item("FieldScale").ToString, ""), headFieldArray(0).Item("FieldLength").ToString) & ")"
+                                sSQL = "Alter Table " & TableName & " Add " & bodyFieldArray(0).Item("FieldName").ToString & " " & bodyFieldArray(0).Item("FieldType").ToString
+                                Dim bNum As Boolean = frmMain.XlsColDataType(bodyFieldArray(0).Item("FieldType").ToString) = 3
+                                If Not (bodyFieldArray(0).Item("FieldLength").ToString = String.Empty) Or Not (bodyFieldArray(0).Item("FieldPrecision").ToString = String.Empty) Then
+                                    sSQL += "(" & IIf(bNum, bodyFieldArray(0).Item("FieldPrecision").ToString & IIf(Not (bodyFieldArray(0).Item("FieldScale").ToString = String.Empty), "," & bodyFieldArray(0).Item("FieldScale").ToString, ""), bodyFieldArray(0).Item("FieldLength").ToString) & ")"
                                 End If
-                                sSQL += IIf(headFieldArray(0).Item("FieldDefault").ToString = String.Empty, "", " Default " & IIf(bTxt, "", "'") & headFieldArray(0).Item("FieldDefault").ToString.Replace("'", "''") & IIf(bTxt, "", "'"))
+                                sSQL += IIf(bodyFieldArray(0).Item("FieldDefault").ToString = String.Empty, "", " Default " & IIf(bNum, "", "'") & bodyFieldArray(0).Item("FieldDefault").ToString.Replace("'", "''") & IIf(bNum, "", "'"))
 
                                 Dim oraCmdCreate As New OleDbCommand(sSQL, oraCn)
                                 oraCmdCreate.ExecuteNonQuery()
@@ -455,15 +455,15 @@ Public Class frmTableDesign
 
                                 ' Copies the values of the old column into the new one before the
                                 ' old column is dropped.
-                                sSQL = "Update " & TableName & " Set " & headFieldArray(0).Item("FieldName").ToString & "=" & Row("FieldName").ToString
+                                sSQL = "Update " & TableName & " Set " & bodyFieldArray(0).Item("FieldName").ToString & "=" & Row("FieldName").ToString
                                 oraCmdCreate = New OleDbCommand(sSQL, oraCn)
                                 oraCmdCreate.ExecuteNonQuery()
                                 oraCmdCreate.Cancel()
 
                                 ' Not Null is set once the values are in, as a table with rows
                                 ' refuses a new Not Null column that has no default.
-                                If headFieldArray(0).Item("FieldNullable") = 0 Then
-                                    oraCmdCreate = New OleDbCommand("Alter Table " & TableName & " Modify (" & headFieldArray(0).Item("FieldName").ToString & " Not Null)", oraCn)
+                                If bodyFieldArray(0).Item("FieldNullable") = 0 Then
+                                    oraCmdCreate = New OleDbCommand("Alter Table " & TableName & " Modify (" & bodyFieldArray(0).Item("FieldName").ToString & " Not Null)", oraCn)
                                     oraCmdCreate.ExecuteNonQuery()
                                     oraCmdCreate.Cancel()
                                 End If
@@ -698,18 +698,18 @@ Public Class frmTableDesign
     Private Function GetSQLCreate() As String
 
         Try
-            Dim sKey, sPK As String
-            sPK = "" : sKey = "Create Table " & TableName & " ("
+            Dim sSQL, sPK As String
+            sPK = "" : sSQL = "Create Table " & TableName & " ("
 
             If dtDesBody.Rows.Count > 0 Then
 
                 For Each Row As DataRow In dtDesBody.Rows
-                    Dim bTxt As Boolean = frmMain.XlsColDataType(Row("FieldType").ToString) = 3
-                    sKey += Row("FieldName").ToString & " " & Row("FieldType").ToString
+                    Dim bNum As Boolean = frmMain.XlsColDataType(Row("FieldType").ToString) = 3
+                    sSQL += Row("FieldName").ToString & " " & Row("FieldType").ToString
                     If Not (Row("FieldLength").ToString = String.Empty) Or Not (Row("FieldPrecision").ToString = String.Empty) Then
-                        sKey += "(" & IIf(bTxt, Row("FieldPrecision").ToString & IIf(Not (Row("FieldScale").ToString = String.Empty), "," & Row("FieldScale").ToString, ""), Row("FieldLength").ToString) & ")"
+                        sSQL += "(" & IIf(bNum, Row("FieldPrecision").ToString & IIf(Not (Row("FieldScale").ToString = String.Empty), "," & Row("FieldScale").ToString, ""), Row("FieldLength").ToString) & ")"
                     End If
-                    sKey += IIf(Row("FieldNullable") = 0, " Not Null", "") & IIf(Row("FieldDefault").ToString = String.Empty, "", " Default " & IIf(bTxt, "", "'") & Row("FieldDefault").ToString.Replace("'", "''") & IIf(bTxt, "", "'")) & ", " & ControlChars.Lf
+                    sSQL += IIf(Row("FieldNullable") = 0, " Not Null", "") & IIf(Row("FieldDefault").ToString = String.Empty, "", " Default " & IIf(bNum, "", "'") & Row("FieldDefault").ToString.Replace("'", "''") & IIf(bNum, "", "'")) & ", " & ControlChars.Lf
                     ' PrimaryKey exists only when creating a table. This method is reached only in
                     ' that mode, since the Script tab is removed when editing.
                     If Row("PrimaryKey").ToString = "1" And Not (Row("FieldName").ToString = String.Empty) Then
@@ -718,22 +718,22 @@ Public Class frmTableDesign
                 Next
 
                 ' Removes the ", " and line feed, three characters, left after the last column.
-                sKey = Mid(sKey, 1, Len(sKey) - 3)
+                sSQL = Mid(sSQL, 1, Len(sSQL) - 3)
                 ' Drops the trailing comma of the key list, so "ID,NAME," becomes "ID,NAME".
-                If Not (sPK = String.Empty) Then sKey += ", primary key (" & Mid(sPK, 1, Len(sPK) - 1) & ")"
+                If Not (sPK = String.Empty) Then sSQL += ", primary key (" & Mid(sPK, 1, Len(sPK) - 1) & ")"
 
-                sKey += ")"
+                sSQL += ")"
             Else
                 Return ("Create Table " & TableName & " ...")
             End If
-            Return sKey
+            Return sSQL
         Catch ex As Exception
             Return ("Create Table " & TableName & " ...")
         End Try
 
     End Function
 
-    Private Sub tbscript_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TabControl1.SelectedIndexChanged
+    Private Sub TabControl1_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TabControl1.SelectedIndexChanged
         ' Entering the Script tab rebuilds the script from the grid, replacing whatever was typed
         ' in rchBox. The result of CheckTable is not used; it is called for the changes it makes
         ' to the rows.
