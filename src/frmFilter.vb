@@ -16,21 +16,21 @@ Public Class frmFilter
     Public tblXtra As New DataTable
     Public strCondition As String = ""
 
-    Private Sub SetupComboBox(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub ShowNumericBuilder(ByVal sender As Object, ByVal e As EventArgs)
         Try
-            Dim gTS As DataGridComboBoxColumn
-            gTS = CType(sender, DataGridComboBoxColumn)
+            Dim col As DataGridComboBoxColumn
+            col = CType(sender, DataGridComboBoxColumn)
 
             ' if a field to be filtered as a numeric field, show the Numeric Expression Builder
             Dim f As Dranelix.frmFilterNumeric = New Dranelix.frmFilterNumeric
             With f
-                .Text = "Set " & gTS.MappingName & " field filter"
-                .Xpresn = tblXtra.Rows(0).Item(gTS.MappingName).ToString
+                .Text = "Set " & col.MappingName & " field filter"
+                .Xpresn = tblXtra.Rows(0).Item(col.MappingName).ToString
                 .ShowDialog()
 
                 ' The builder's Xpresn is stored back however the dialog was closed, then the
                 ' preview is rebuilt.
-                tblXtra.Rows(0).Item(gTS.MappingName) = .Xpresn
+                tblXtra.Rows(0).Item(col.MappingName) = .Xpresn
                 Me.LoadRangeExprssn()
                 .Dispose()
             End With
@@ -38,7 +38,7 @@ Public Class frmFilter
         End Try
     End Sub
 
-    Private Sub SetupDTXPButtonColumn(ByVal sender As DataGridXPButtonColumn, ByVal ColumnName As String, ByVal strCaption As String)
+    Private Sub ShowDateBuilder(ByVal sender As DataGridXPButtonColumn, ByVal ColumnName As String, ByVal strCaption As String)
         Try
 
             ' if a field to be filtered as a Date field, show the Date Expression Builder
@@ -59,21 +59,21 @@ Public Class frmFilter
 
     End Sub
 
-    Private Sub SetupDTTextBoxColumn(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub ShowStringBuilder(ByVal sender As Object, ByVal e As EventArgs)
         Try
 
-            Dim gTS As DataGridComboBoxColumn
-            gTS = CType(sender, DataGridComboBoxColumn)
+            Dim col As DataGridComboBoxColumn
+            col = CType(sender, DataGridComboBoxColumn)
 
 
             ' if text field has to be filtered, show the String Expression Builder
             Dim f As Dranelix.frmFilterString = New Dranelix.frmFilterString
             With f
-                .Text = "Set " & gTS.MappingName & " field filter"
-                .Xpresn = tblXtra.Rows(0).Item(gTS.MappingName).ToString
+                .Text = "Set " & col.MappingName & " field filter"
+                .Xpresn = tblXtra.Rows(0).Item(col.MappingName).ToString
                 .ShowDialog()
 
-                tblXtra.Rows(0).Item(gTS.MappingName) = .Xpresn
+                tblXtra.Rows(0).Item(col.MappingName) = .Xpresn
                 Me.LoadRangeExprssn()
                 .Dispose()
             End With
@@ -84,16 +84,16 @@ Public Class frmFilter
     Private Sub btn_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnFilter.Click, btnClose.Click, btnHelp.Click
         Try
 
-            Dim gTS As XPButton
-            gTS = CType(sender, XPButton)
+            Dim btn As XPButton
+            btn = CType(sender, XPButton)
 
-            If gTS.Name = "btnHelp" Then
+            If btn.Name = "btnHelp" Then
                 Dim hs As HelpSystem
 
                 hs = New HelpSystem
                 hs.Activate(7)
                 Return
-            ElseIf gTS.Name = "btnFilter" Then
+            ElseIf btn.Name = "btnFilter" Then
                 Dim dr As DataRow = tbl.Rows(0)
                 Dim dc As DataColumn
                 ' Filtered is only ever set to True here, never reset, so it stays True once any
@@ -146,14 +146,14 @@ Public Class frmFilter
             Dim nndx As Integer = xlstyp.XlsColDataType(Mid(dc.DataType.ToString, 8))
             If nndx = 2 Then
                 Dim btnCol As New DataGridXPButtonColumn
-                AddHandler btnCol.ButtonClick, AddressOf SetupDTXPButtonColumn
+                AddHandler btnCol.ButtonClick, AddressOf ShowDateBuilder
                 col = btnCol
             Else
                 Dim cboCol As New DataGridComboBoxColumn(New DataTableDistinct().SelectDistinct(src, dc.ColumnName), 0, 0, True, False, False, DataGridComboBoxColumn.DisplayModes.ShowValueMember, 0, nndx <> 5)
                 If nndx < 2 Then
-                    AddHandler cboCol.ExtraButtonClick, AddressOf SetupDTTextBoxColumn
+                    AddHandler cboCol.ExtraButtonClick, AddressOf ShowStringBuilder
                 ElseIf nndx <> 5 Then
-                    AddHandler cboCol.ExtraButtonClick, AddressOf SetupComboBox
+                    AddHandler cboCol.ExtraButtonClick, AddressOf ShowNumericBuilder
                 End If
                 col = cboCol
             End If
@@ -229,21 +229,21 @@ Public Class frmFilter
                 Me.RichTextBox1.Text = strCondition
             End If
 
-            Dim boundColumn As String
+            Dim fieldXpresn As String
             Dim sFieldName As String
             For Each dc In tblXtra.Columns
                 If (tblXtra.Rows(0).Item(dc)).ToString <> "" Then
                     ' A leading "#" is stripped before the expression is used.
                     If (tblXtra.Rows(0).Item(dc)).ToString.Substring(0, 1) = "#" Then
-                        boundColumn = (tblXtra.Rows(0).Item(dc)).ToString.Substring(1)
+                        fieldXpresn = (tblXtra.Rows(0).Item(dc)).ToString.Substring(1)
                     Else
-                        boundColumn = (tblXtra.Rows(0).Item(dc)).ToString
+                        fieldXpresn = (tblXtra.Rows(0).Item(dc)).ToString
                     End If
 
                     sFieldName = dc.ColumnName
                     ' Each "^and^" repeats the field name, so "^|^> 5^and^< 10" on column Qty
                     ' gives "Qty > 5 and Qty < 10".
-                    xprsn = xprsn & sFieldName & (Replace(Replace(boundColumn, "^|^", " "), "^and^", " and " & dc.ColumnName & " "))
+                    xprsn = xprsn & sFieldName & (Replace(Replace(fieldXpresn, "^|^", " "), "^and^", " and " & dc.ColumnName & " "))
                     xprsn = xprsn & " and "
                 End If
             Next

@@ -56,7 +56,7 @@ Public Class frmFilterDate
 
 #End Region
 
-    Private Sub cmdRemove_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnClear.Click, btnClose.Click, btnFilter.Click
+    Private Sub ButtonClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnClear.Click, btnClose.Click, btnFilter.Click
         Try
             Dim btn As XPButton = sender
             Select Case btn.Name

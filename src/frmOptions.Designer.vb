@@ -43,7 +43,7 @@ Partial Class frmOptions
     Friend WithEvents Label10 As System.Windows.Forms.Label
     Friend WithEvents btnForeColor As System.Windows.Forms.Button
     Friend WithEvents Panel2 As System.Windows.Forms.Panel
-    Friend WithEvents btnAltForeColor As System.Windows.Forms.Button
+    Friend WithEvents btnTtlForeColor As System.Windows.Forms.Button
     Friend WithEvents btnAltBackColor As System.Windows.Forms.Button
     Friend WithEvents btnReset As Dranelix.XPButton
     Friend WithEvents btnTtlBackColor As System.Windows.Forms.Button
@@ -67,7 +67,7 @@ Partial Class frmOptions
         Me.Label11 = New System.Windows.Forms.Label
         Me.btnReset = New Dranelix.XPButton
         Me.btnFont = New Dranelix.XPButton
-        Me.btnAltForeColor = New System.Windows.Forms.Button
+        Me.btnTtlForeColor = New System.Windows.Forms.Button
         Me.Label9 = New System.Windows.Forms.Label
         Me.btnAltBackColor = New System.Windows.Forms.Button
         Me.Label10 = New System.Windows.Forms.Label
@@ -121,7 +121,7 @@ Partial Class frmOptions
         '
         'Panel4
         '
-        Me.Panel4.Controls.AddRange(New System.Windows.Forms.Control() {Me.btnTtlBackColor, Me.Label11, Me.btnReset, Me.btnFont, Me.btnAltForeColor, Me.Label9, Me.btnAltBackColor, Me.Label10, Me.btnForeColor, Me.Label8, Me.btnBackColor, Me.Label7, Me.chbAlter, Me.chbRowID})
+        Me.Panel4.Controls.AddRange(New System.Windows.Forms.Control() {Me.btnTtlBackColor, Me.Label11, Me.btnReset, Me.btnFont, Me.btnTtlForeColor, Me.Label9, Me.btnAltBackColor, Me.Label10, Me.btnForeColor, Me.Label8, Me.btnBackColor, Me.Label7, Me.chbAlter, Me.chbRowID})
         Me.Panel4.Location = New System.Drawing.Point(1, 248)
         Me.Panel4.Name = "Panel4"
         Me.Panel4.Size = New System.Drawing.Size(362, 86)
@@ -168,12 +168,12 @@ Partial Class frmOptions
         Me.btnFont.TabIndex = 7
         Me.btnFont.Text = "Font"
         '
-        'btnAltForeColor
+        'btnTtlForeColor
         '
-        Me.btnAltForeColor.Location = New System.Drawing.Point(312, 42)
-        Me.btnAltForeColor.Name = "btnAltForeColor"
-        Me.btnAltForeColor.Size = New System.Drawing.Size(20, 16)
-        Me.btnAltForeColor.TabIndex = 5
+        Me.btnTtlForeColor.Location = New System.Drawing.Point(312, 42)
+        Me.btnTtlForeColor.Name = "btnTtlForeColor"
+        Me.btnTtlForeColor.Size = New System.Drawing.Size(20, 16)
+        Me.btnTtlForeColor.TabIndex = 5
         '
         'Label9
         '

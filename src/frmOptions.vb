@@ -34,7 +34,7 @@ Public Class frmOptions
         btnBackColor.BackColor = frm.StringToColor(CStr(ADGBackColor))
         btnForeColor.BackColor = frm.StringToColor(CStr(ADGForeColor))
         btnAltBackColor.BackColor = frm.StringToColor(CStr(ADGAltBackColor))
-        btnAltForeColor.BackColor = frm.StringToColor(CStr(ADGTtlForeColor))
+        btnTtlForeColor.BackColor = frm.StringToColor(CStr(ADGTtlForeColor))
         btnTtlBackColor.BackColor = frm.StringToColor(CStr(ADGTtlBackColor))
         chbAlter.Checked = AAlternate
         chbRowID.Checked = AShowRowID
@@ -56,7 +56,7 @@ Public Class frmOptions
         SaveSetting("Dranelix", "Options", "BackColor", CStr(btnBackColor.BackColor.ToArgb))
         SaveSetting("Dranelix", "Options", "ForeColor", CStr(btnForeColor.BackColor.ToArgb))
         SaveSetting("Dranelix", "Options", "AltBackColor", CStr(btnAltBackColor.BackColor.ToArgb))
-        SaveSetting("Dranelix", "Options", "TtlForeColor", CStr(btnAltForeColor.BackColor.ToArgb))
+        SaveSetting("Dranelix", "Options", "TtlForeColor", CStr(btnTtlForeColor.BackColor.ToArgb))
         SaveSetting("Dranelix", "Options", "TtlBackColor", CStr(btnTtlBackColor.BackColor.ToArgb))
         SaveSetting("Dranelix", "Options", "Alternate", CStr(chbAlter.Checked))
         SaveSetting("Dranelix", "Options", "ShowRowID", CStr(chbRowID.Checked))
@@ -111,7 +111,7 @@ Public Class frmOptions
             chbErrMsg.Checked = AReportErrors
         End If
     End Sub
-    Private Sub btnBackColor_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnBackColor.Click, btnForeColor.Click, btnAltBackColor.Click, btnAltForeColor.Click, btnTtlBackColor.Click
+    Private Sub btnBackColor_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnBackColor.Click, btnForeColor.Click, btnAltBackColor.Click, btnTtlForeColor.Click, btnTtlBackColor.Click
         ' One handler serves all five colour buttons, and each button's BackColor holds its chosen
         ' colour.
         ColorDialog1.Color = CType(sender.BackColor, System.Drawing.Color)
@@ -121,7 +121,7 @@ Public Class frmOptions
         ' The font is not reset here.
         btnBackColor.BackColor = frm.StringToColor("-1")
         btnAltBackColor.BackColor = frm.StringToColor("-2894893")
-        btnAltForeColor.BackColor = frm.StringToColor("-8689426")
+        btnTtlForeColor.BackColor = frm.StringToColor("-8689426")
         btnForeColor.BackColor = frm.StringToColor("-12042869")
         btnTtlBackColor.BackColor = frm.StringToColor("-1644806")
         chbAlter.Checked = True
