@@ -5,7 +5,7 @@ Partial Public Class ImagingVariables
     ''' </summary>
     ''' <param name="ImgByte">Image in Byte Array</param>
     ''' <returns>Image</returns>
-    Public Function StringImage(ByVal ImgByte As Byte()) As Image
+    Public Function ImageFromBytes(ByVal ImgByte As Byte()) As Image
         Try
             Dim ms As New IO.MemoryStream(ImgByte)
             Return Image.FromStream(ms)

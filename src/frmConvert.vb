@@ -853,17 +853,17 @@ Public Class frmConvert
     ''' </summary>
     Private Function ReportRows(ByVal mdbtbl As DataTable, ByVal row As DataRow, ByVal pstStream As String, ByVal TabCount As Integer, ByVal FileType As String) As String
         Try
-            Dim rtf As DataRelation, rowx() As DataRow, rowz As DataRow, i As Integer, strComma As String
+            Dim rtf As DataRelation, rowx() As DataRow, rowz As DataRow, i As Integer, strIndent As String
             ' Indent prefix for this level, e.g. TabCount 2 gives ",," for CSV, two tabs for text,
             ' and "<TD></TD><TD></TD>" for HTML.
             For i = 1 To TabCount
                 Select Case FileType
                     Case "txt"
-                        strComma = strComma + vbTab
+                        strIndent = strIndent + vbTab
                     Case "csv"
-                        strComma = strComma + ","
+                        strIndent = strIndent + ","
                     Case "htm"
-                        strComma = strComma + "<TD></TD>"
+                        strIndent = strIndent + "<TD></TD>"
                 End Select
             Next 'for i 
             For Each rtf In mdbtbl.ChildRelations
@@ -876,7 +876,7 @@ Public Class frmConvert
                         If rowz.Table.Columns(i).ColumnMapping <> MappingType.Hidden Then
                             If firstTime1 Then
                                 If FileType = "htm" Then pstStream = pstStream & "<TR>"
-                                pstStream = pstStream & strComma
+                                pstStream = pstStream & strIndent
                                 firstTime1 = False
                             End If
                             Select Case FileType

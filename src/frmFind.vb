@@ -48,7 +48,7 @@ Partial Public Class frmFind
         cbxReplace.Visible = False
         ' In Find mode the Replace button toggles to Replace mode rather than replacing, and this
         ' image marks that.
-        btnReplace.Image = Me.oImgVar.StringImage(Me.oImgVar.ReplGif)
+        btnReplace.Image = Me.oImgVar.ImageFromBytes(Me.oImgVar.ReplGif)
         btnReplaceAll.Visible = False
         ' The Close button moves up into the hidden Replace All slot: 37 + 25 + 7 = 69. The form
         ' height above ends just below that slot, at 69 + 26 + 7 = 102 client pixels.
